@@ -7,7 +7,6 @@ Namespace H2Classes_
 
     '○ WebKen.
     <ComClass()> _
-    <ClassInterface(ClassInterfaceType.None)> _
     Public Class H2Classes_WebKen
         'クラスを生成する.
         Public WebKen As H2Classes.WebKen.WebKensetuBukka
@@ -93,7 +92,6 @@ Namespace H2_
 #Region "クラス"
     '○ 明細選択 SK700.
     <ComClass()> _
-    <ClassInterface(ClassInterfaceType.None)> _
     Public Class H2_Sentaku
         'クラスを生成する.
         Public Sentaku As H2.Sentaku.ItiranhyoYobidashi
@@ -154,7 +152,6 @@ Namespace H2_
 
     '○ 代価表作成 SK500.
     <ComClass()> _
-    <ClassInterface(ClassInterfaceType.None)> _
     Public Class H2_Tankahyo
         'クラスを生成する.
         Public Tankahyo As H2.Tankahyo.H2_SP_Yobidashi
@@ -189,7 +186,6 @@ Namespace H2_
     ''' long as this object.
     ''' </summary>
     <ComClass()> _
-    <ClassInterface(ClassInterfaceType.None)> _
     Public Class H2_Sekisan
 
         'クラスを生成する.
@@ -313,7 +309,6 @@ Namespace H2_
     ''' New.
     ''' </summary>
     <ComClass()> _
-    <ClassInterface(ClassInterfaceType.None)> _
     Public Class H2_Kihon
         'クラスを生成する.
         Public Kihon_KikaiSetubi As H2.Kihon.VB6_KikaiSetubi

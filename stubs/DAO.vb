@@ -1,0 +1,773 @@
+' Stand-in for Microsoft DAO (the Jet engine's COM library), which can't be had here. It hands the
+' work on to SQLite through Mono.Data.Sqlite: a database is an SQLite file at the path given, and
+' DAO's field types are kept in each column's declared type (TEXT(50), INT, MEMO, ...).
+' What SQLite's schema can't hold (table properties, AllowZeroLength, an index's Primary, Required
+' and IgnoreNulls) is kept only while the Database object is open, on the TableDef objects that its
+' TableDefs hands out.
+Namespace DAO
+
+Public Module Jet
+    Friend ReadOnly TypeNames() As String = {"", "BIT", "TINYINT", "SMALLINT", "INT", "CURRENCY", "REAL", "DOUBLE", "DATETIME", "BINARY", "TEXT", "BLOB", "MEMO"}
+    Friend ReadOnly TypeSizes() As Integer = {0, 1, 1, 2, 4, 8, 4, 8, 8, 0, 255, 0, 0}
+
+    ''' <summary>
+    ''' Fills DBEngine.Errors with the error, then throws it; a VB caller sees Number in Err.Number.
+    ''' </summary>
+    Public Sub Fail(ByVal Number As Integer, ByVal Description As String)
+        DBEngine.AllErrors.List.Clear()
+        DBEngine.AllErrors.List.Add(New [Error] With {.Number = Number, .Description = Description})
+        Throw New System.Runtime.InteropServices.COMException(Description, &H800A0000 Or Number)
+    End Sub
+
+    Friend Function Q(ByVal name As String) As String
+        Return """" & name.Replace("""", """""") & """"
+    End Function
+End Module
+
+Public Class DAOCollection(Of T)
+    Implements IEnumerable
+    Friend ReadOnly List As New List(Of T)
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return List.Count
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(ByVal Index As Object) As T
+        Get
+            Dim found As T = If(TypeOf Index Is String, Find(Index), If(Index >= 0 AndAlso Index < List.Count, List(Index), Nothing))
+            If found Is Nothing Then Fail(3265, "Item not found in this collection.")
+            Return found
+        End Get
+    End Property
+
+    Friend Function Find(ByVal Name As String) As T
+        Return List.Find(Function(o) String.Equals(CObj(o).Name, Name, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    Public Overridable Sub Append(ByVal Obj As T)
+        List.Add(Obj)
+    End Sub
+
+    Public Overridable Sub Delete(ByVal Name As String)
+        List.Remove(Item(Name))
+    End Sub
+
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return List.GetEnumerator()
+    End Function
+End Class
+
+Public Class Errors : Inherits DAOCollection(Of [Error]) : End Class
+Public Class Databases : Inherits DAOCollection(Of Database) : End Class
+Public Class Recordsets : Inherits DAOCollection(Of Recordset) : End Class
+Public Class Properties : Inherits DAOCollection(Of [Property]) : End Class
+Public Class Containers : Inherits DAOCollection(Of Container) : End Class
+
+Public Class [Error]
+    Public Property Number As Integer
+    Public Property Description As String
+End Class
+
+Public Class Container
+    Public Property Name As String
+End Class
+
+Public Class [Property]
+    Public Property Name As String
+    Public Property Type As Object
+    Public Property Value As Object
+End Class
+
+Public Class DBEngine
+    Friend Shared ReadOnly AllErrors As New Errors
+    Public Property SystemDB As String
+
+    Public ReadOnly Property Errors() As Errors
+        Get
+            Return AllErrors
+        End Get
+    End Property
+
+    Public Function CreateWorkspace(ByVal Name As String, ByVal UserName As String, ByVal Password As String, Optional ByVal UseType As Object = 2) As Workspace
+        Return New Workspace With {.Name = Name}
+    End Function
+
+    Public Function CreateDatabase(ByVal Name As String, ByVal Locale As Object, Optional ByVal Options As Object = Nothing) As Database
+        Return New Workspace().CreateDatabase(Name, Locale, Options)
+    End Function
+
+    Public Function OpenDatabase(ByVal Name As String, Optional ByVal Options As Object = False, Optional ByVal [ReadOnly] As Object = False, Optional ByVal Connect As Object = Nothing) As Database
+        Return New Workspace().OpenDatabase(Name, Options, [ReadOnly], Connect)
+    End Function
+End Class
+
+Public Class Workspace
+    Public Property Name As String
+    Public ReadOnly Property Databases As New Databases
+
+    Public Function CreateDatabase(ByVal Name As String, ByVal Locale As Object, Optional ByVal Options As Object = Nothing) As Database
+        If File.Exists(Name) Then Fail(3204, "Database already exists.")
+        Return Open(New Database(Me, Name, False))
+    End Function
+
+    Public Function OpenDatabase(ByVal Name As String, Optional ByVal Options As Object = False, Optional ByVal [ReadOnly] As Object = False, Optional ByVal Connect As Object = Nothing) As Database
+        If Not File.Exists(Name) Then Fail(3024, "Could not find file '" & Name & "'.")
+        Return Open(New Database(Me, Name, CBool([ReadOnly])))
+    End Function
+
+    Private Function Open(ByVal db As Database) As Database
+        Databases.Append(db)
+        Return db
+    End Function
+
+    Public Sub BeginTrans()
+        RunAll("BEGIN")
+    End Sub
+
+    Public Sub CommitTrans()
+        RunAll("COMMIT")
+    End Sub
+
+    Public Sub Rollback()
+        RunAll("ROLLBACK")
+    End Sub
+
+    Private Sub RunAll(ByVal sql As String)
+        For Each db In Databases.List
+            db.Run(sql)
+        Next
+    End Sub
+
+    Public Sub Close()
+        For Each db In Databases.List.ToArray()
+            db.Close()
+        Next
+    End Sub
+End Class
+
+Friend Class Rows
+    Friend Names As New List(Of String), Types As New List(Of String), Data As New List(Of Object())
+End Class
+
+Public Class Database
+    Private ReadOnly m_Workspace As Workspace
+    Private ReadOnly m_Connection As SqliteConnection
+    Private m_TableDefs As TableDefs, m_QueryDefs As QueryDefs
+    Friend ReadOnly IsReadOnly As Boolean
+    Public ReadOnly Property Name As String
+    Public ReadOnly Property Recordsets As New Recordsets
+    Public ReadOnly Property Containers As New Containers
+
+    Friend Sub New(ByVal ws As Workspace, ByVal path As String, ByVal ro As Boolean)
+        m_Workspace = ws : Name = path : IsReadOnly = ro
+        m_Connection = New SqliteConnection("Data Source=" & path & If(ro, ";Read Only=True", ""))
+        m_Connection.Open()
+        For Each c In {"Databases", "Tables", "Relationships"}
+            Containers.Append(New Container With {.Name = c})
+        Next
+    End Sub
+
+    Private Function Command(ByVal sql As String, ByVal args() As Object) As SqliteCommand
+        Dim cmd As New SqliteCommand(sql, m_Connection)
+        For i = 0 To args.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, If(args(i), DBNull.Value))
+        Next
+        Return cmd
+    End Function
+
+    Friend Function Run(ByVal sql As String, ParamArray args() As Object) As Integer
+        Try
+            Using cmd = Command(sql, args)
+                Return cmd.ExecuteNonQuery()
+            End Using
+        Catch ex As SqliteException
+            Fail(If(ex.Message.Contains("UNIQUE"), 3022, 3000), ex.Message)
+        End Try
+    End Function
+
+    Friend Function Query(ByVal sql As String, ParamArray args() As Object) As Rows
+        Try
+            Dim result As New Rows
+            Using cmd = Command(sql, args), r = cmd.ExecuteReader()
+                For i = 0 To r.FieldCount - 1
+                    result.Names.Add(r.GetName(i))
+                    result.Types.Add(r.GetDataTypeName(i))
+                Next
+                While r.Read()
+                    Dim v(r.FieldCount - 1) As Object
+                    r.GetValues(v)
+                    result.Data.Add(v)
+                End While
+            End Using
+            Return result
+        Catch ex As SqliteException
+            Fail(3000, ex.Message)
+        End Try
+    End Function
+
+    Public Sub Execute(ByVal Query As String, Optional ByVal Options As Object = Nothing)
+        Run(Query)
+    End Sub
+
+    Public Function OpenRecordset(ByVal Name As String, Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal LockEdit As Object = Nothing) As Recordset
+        Dim rs As New Recordset(Me, Name, Type)
+        Recordsets.Append(rs)
+        Return rs
+    End Function
+
+    Public Function CreateTableDef(Optional ByVal Name As Object = Nothing, Optional ByVal Attributes As Object = Nothing, Optional ByVal SourceTableName As Object = Nothing, Optional ByVal Connect As Object = Nothing) As TableDef
+        Return New TableDef With {.Name = Name, .Attributes = Attributes, .SourceTableName = SourceTableName, .Connect = Connect}
+    End Function
+
+    Public Function CreateQueryDef(Optional ByVal Name As String = "", Optional ByVal SQLText As Object = Nothing) As QueryDef
+        Dim qd As New QueryDef(Me) With {.Name = Name, .SQL = SQLText}
+        If Name <> "" Then
+            Run("CREATE VIEW " & Q(Name) & " AS " & qd.SQL)
+            m_QueryDefs = Nothing
+        End If
+        Return qd
+    End Function
+
+    Public ReadOnly Property TableDefs() As TableDefs
+        Get
+            If m_TableDefs Is Nothing Then
+                m_TableDefs = New TableDefs(Me)
+                m_TableDefs.Refresh()
+            End If
+            Return m_TableDefs
+        End Get
+    End Property
+
+    Public ReadOnly Property QueryDefs() As QueryDefs
+        Get
+            If m_QueryDefs Is Nothing Then
+                m_QueryDefs = New QueryDefs(Me)
+                For Each r In Query("SELECT name, sql FROM sqlite_master WHERE type = 'view'").Data
+                    m_QueryDefs.List.Add(New QueryDef(Me) With {.Name = r(0), .SQL = Mid(r(1), InStr(1, r(1), " AS ", CompareMethod.Text) + 4)})
+                Next
+            End If
+            Return m_QueryDefs
+        End Get
+    End Property
+
+    Public Sub Close()
+        m_Connection.Close()
+        m_Workspace.Databases.List.Remove(Me)
+    End Sub
+End Class
+
+Public Class TableDefs : Inherits DAOCollection(Of TableDef)
+    Private ReadOnly m_Database As Database
+
+    Friend Sub New(ByVal db As Database)
+        m_Database = db
+    End Sub
+
+    Public Overrides Sub Append(ByVal Obj As TableDef)
+        If Find(Obj.Name) IsNot Nothing Then Fail(3010, "Table '" & Obj.Name & "' already exists.")
+        m_Database.Run("CREATE TABLE " & Q(Obj.Name) & " (" & Obj.ColumnsSql() & ")")
+        Obj.Database = m_Database
+        For Each idx In Obj.Indexes.List
+            idx.Create(Obj)
+        Next
+        List.Add(Obj)
+    End Sub
+
+    Public Overrides Sub Delete(ByVal Name As String)
+        Dim td = Item(Name)
+        m_Database.Run("DROP TABLE " & Q(td.Name))
+        List.Remove(td)
+    End Sub
+
+    Public Sub Refresh()
+        Dim old = List.ToArray()
+        List.Clear()
+        For Each r In m_Database.Query("SELECT name FROM sqlite_master WHERE type = 'table' AND substr(name, 1, 7) <> 'sqlite_' ORDER BY name").Data
+            Dim td = If(Array.Find(old, Function(t) t.Name = r(0)), New TableDef With {.Name = r(0)})
+            td.Load(m_Database)
+            List.Add(td)
+        Next
+    End Sub
+End Class
+
+Public Class TableDef
+    Friend Database As Database
+    Private m_Name As String
+    Public Property Attributes As Object
+    Public Property SourceTableName As Object
+    Public Property Connect As Object
+    Public ReadOnly Property Fields As New Fields With {.Owner = Me}
+    Public ReadOnly Property Indexes As New Indexes With {.Owner = Me}
+    Public ReadOnly Property Properties As New Properties
+
+    Public Property Name() As String
+        Get
+            Return m_Name
+        End Get
+        Set(ByVal value As String)
+            If Database IsNot Nothing Then Database.Run("ALTER TABLE " & Q(m_Name) & " RENAME TO " & Q(value))
+            m_Name = value
+        End Set
+    End Property
+
+    Public Function CreateField(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Size As Object = Nothing) As Field
+        Return New Field(Name, Type, Size)
+    End Function
+
+    Public Function CreateIndex(Optional ByVal Name As Object = Nothing) As Index
+        Return New Index With {.Name = Name}
+    End Function
+
+    Public Function CreateProperty(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Value As Object = Nothing, Optional ByVal DDL As Object = Nothing) As [Property]
+        Return New [Property] With {.Name = Name, .Type = Type, .Value = Value}
+    End Function
+
+    Friend Function ColumnsSql() As String
+        Return String.Join(", ", Fields.List.Select(Function(f) f.Sql()))
+    End Function
+
+    ''' <summary>
+    ''' Reads the columns and indexes from the file; fields and indexes that are still there keep
+    ''' their objects, and with them what the file doesn't hold.
+    ''' </summary>
+    Friend Sub Load(ByVal db As Database)
+        Database = db
+        Dim oldFields = Fields.List.ToArray(), oldIndexes = Indexes.List.ToArray()
+        Fields.List.Clear()
+        For Each r In db.Query("SELECT name, type, ""notnull"", dflt_value FROM pragma_table_info(@p0)", m_Name).Data
+            Dim f = If(Array.Find(oldFields, Function(x) x.Name = r(0)), New Field(r(0), Nothing, Nothing))
+            f.Declare(r(1))
+            f.m_Required = r(2) <> 0
+            f.DefaultValue = If(IsDBNull(r(3)), Nothing, r(3))
+            f.Table = Me
+            Fields.List.Add(f)
+        Next
+        Indexes.List.Clear()
+        For Each r In db.Query("SELECT name, ""unique"" FROM pragma_index_list(@p0) WHERE origin = 'c'", m_Name).Data
+            Dim sqlName As String = r(0)
+            Dim idx = If(Array.Find(oldIndexes, Function(x) x.SqlName = sqlName), New Index With {.Name = Mid(sqlName, InStr(sqlName, ".") + 1)})
+            idx.SqlName = sqlName
+            idx.Unique = r(1) <> 0
+            idx.Fields.List.Clear()
+            For Each c In db.Query("SELECT name FROM pragma_index_info(@p0) ORDER BY seqno", sqlName).Data
+                idx.Fields.List.Add(New Field(c(0), Nothing, Nothing))
+            Next
+            Indexes.List.Add(idx)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' SQLite can't change a column's constraints, so the table is made again with the fields as
+    ''' they stand now, its rows copied over and its indexes made again.
+    ''' </summary>
+    Friend Sub Rebuild()
+        Dim t = Q(m_Name), copy = Q(m_Name & "~")
+        Database.Run("SAVEPOINT rebuild")
+        Try
+            Database.Run("CREATE TABLE " & copy & " (" & ColumnsSql() & ")")
+            Database.Run("INSERT INTO " & copy & " SELECT * FROM " & t)
+            Database.Run("DROP TABLE " & t)
+            Database.Run("ALTER TABLE " & copy & " RENAME TO " & t)
+            For Each idx In Indexes.List
+                idx.Create(Me)
+            Next
+            Database.Run("RELEASE rebuild")
+        Catch
+            Database.Run("ROLLBACK TO rebuild")
+            Database.Run("RELEASE rebuild")
+            Throw
+        End Try
+    End Sub
+End Class
+
+Public Class Fields : Inherits DAOCollection(Of Field)
+    Friend Owner As TableDef
+
+    Public Overrides Sub Append(ByVal Obj As Field)
+        If Owner IsNot Nothing Then
+            If Owner.Database IsNot Nothing Then Owner.Database.Run("ALTER TABLE " & Q(Owner.Name) & " ADD COLUMN " & Obj.Sql())
+            Obj.Table = Owner
+        End If
+        List.Add(Obj)
+    End Sub
+
+    Public Overrides Sub Delete(ByVal Name As String)
+        Dim f = Item(Name)
+        If Owner?.Database IsNot Nothing Then Owner.Database.Run("ALTER TABLE " & Q(Owner.Name) & " DROP COLUMN " & Q(f.Name))
+        List.Remove(f)
+    End Sub
+End Class
+
+Public Class Field
+    Friend Table As TableDef, Recordset As Recordset, Ordinal As Integer
+    Friend m_Required As Boolean
+    Private m_Name As String, m_Type As Short, m_Size As Integer
+    Public Property AllowZeroLength As Boolean
+    Public Property DefaultValue As Object
+
+    Friend Sub New(ByVal name As String, ByVal type As Object, ByVal size As Object)
+        m_Name = name
+        m_Type = If(type, 0)
+        m_Size = If(size, TypeSizes(m_Type))
+    End Sub
+
+    Friend Sub [Declare](ByVal decl As String)
+        Dim p = decl.IndexOf("(")
+        m_Type = Math.Max(0, Array.IndexOf(TypeNames, If(p < 0, decl, decl.Substring(0, p)).Trim().ToUpper()))
+        m_Size = If(p < 0, TypeSizes(m_Type), CInt(decl.Substring(p + 1).TrimEnd(")"c)))
+    End Sub
+
+    Friend Function Sql() As String
+        Return Q(m_Name) & " " & TypeNames(m_Type) & If(m_Type = 10, "(" & m_Size & ")", "") & If(m_Required, " NOT NULL", "") & If(Len(DefaultValue & "") > 0, " DEFAULT " & DefaultValue, "")
+    End Function
+
+    Private ReadOnly Property InFile() As Boolean
+        Get
+            Return Table?.Database IsNot Nothing
+        End Get
+    End Property
+
+    Public Property Name() As String
+        Get
+            Return m_Name
+        End Get
+        Set(ByVal value As String)
+            If InFile Then Table.Database.Run("ALTER TABLE " & Q(Table.Name) & " RENAME COLUMN " & Q(m_Name) & " TO " & Q(value))
+            m_Name = value
+        End Set
+    End Property
+
+    Public ReadOnly Property Type() As Short
+        Get
+            Return m_Type
+        End Get
+    End Property
+
+    Public Property Size() As Integer
+        Get
+            Return m_Size
+        End Get
+        Set(ByVal value As Integer)
+            If InFile OrElse Recordset IsNot Nothing Then Fail(3219, "Invalid operation.")
+            m_Size = value
+        End Set
+    End Property
+
+    Public Property Required() As Boolean
+        Get
+            Return m_Required
+        End Get
+        Set(ByVal value As Boolean)
+            m_Required = value
+            If InFile Then Table.Rebuild()
+        End Set
+    End Property
+
+    Public Property Value() As Object
+        Get
+            Return Recordset.GetValue(Ordinal)
+        End Get
+        Set(ByVal value As Object)
+            Recordset.SetValue(Ordinal, value)
+        End Set
+    End Property
+
+    Public ReadOnly Property FieldSize() As Integer
+        Get
+            Return Len(Value & "")
+        End Get
+    End Property
+End Class
+
+Public Class Indexes : Inherits DAOCollection(Of Index)
+    Friend Owner As TableDef
+
+    Public Overrides Sub Append(ByVal Obj As Index)
+        If Owner.Database IsNot Nothing Then Obj.Create(Owner)
+        List.Add(Obj)
+    End Sub
+
+    Public Overrides Sub Delete(ByVal Name As String)
+        Dim idx = Item(Name)
+        If Owner.Database IsNot Nothing Then Owner.Database.Run("DROP INDEX " & Q(idx.SqlName))
+        List.Remove(idx)
+    End Sub
+End Class
+
+Public Class Index
+    ''' <summary>SQLite's index names are one per file, Jet's one per table: the file holds "table.index".</summary>
+    Friend SqlName As String
+    Public Property Name As String
+    Public Property Primary As Boolean
+    Public Property Unique As Boolean
+    Public Property Required As Boolean
+    Public Property IgnoreNulls As Boolean
+    Public ReadOnly Property Fields As New Fields
+
+    Public Function CreateField(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Size As Object = Nothing) As Field
+        Return New Field(Name, Type, Size)
+    End Function
+
+    Friend Sub Create(ByVal td As TableDef)
+        SqlName = td.Name & "." & Name
+        Unique = Unique Or Primary
+        td.Database.Run("CREATE " & If(Unique, "UNIQUE ", "") & "INDEX " & Q(SqlName) & " ON " & Q(td.Name) & " (" & String.Join(", ", Fields.List.Select(Function(f) Q(f.Name))) & ")")
+    End Sub
+End Class
+
+Public Class QueryDefs : Inherits DAOCollection(Of QueryDef)
+    Private ReadOnly m_Database As Database
+
+    Friend Sub New(ByVal db As Database)
+        m_Database = db
+    End Sub
+
+    Public Overrides Sub Delete(ByVal Name As String)
+        Dim qd = Item(Name)
+        m_Database.Run("DROP VIEW " & Q(qd.Name))
+        List.Remove(qd)
+    End Sub
+End Class
+
+Public Class QueryDef
+    Private ReadOnly m_Database As Database
+    Public Property Name As String
+    Public Property SQL As String
+
+    Friend Sub New(ByVal db As Database)
+        m_Database = db
+    End Sub
+
+    Public Function OpenRecordset(Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal LockEdit As Object = Nothing) As Recordset
+        Return m_Database.OpenRecordset(If(Name <> "", Name, SQL), Type)
+    End Function
+End Class
+
+''' <summary>
+''' The rows are read when the recordset opens (and again when Index is set). Each row is an
+''' array whose element 0 is the row's id (its rowid for a table, else its place), then the fields.
+''' </summary>
+Public Class Recordset
+    Private ReadOnly m_Database As Database
+    Private ReadOnly m_Table As String
+    Private m_Rows As List(Of Object())
+    Private m_Position, m_Seen As Integer
+    Private m_Deleted, m_Adding, m_NoMatch As Boolean
+    Private m_Buffer() As Object
+    Private ReadOnly m_Changed As New List(Of Integer)
+    Private m_Index As String
+    Private m_LastModified As Object
+    Public ReadOnly Property Name As String
+    Public ReadOnly Property Type As Short
+    Public ReadOnly Property Fields As New Fields
+
+    Friend Sub New(ByVal db As Database, ByVal source As String, ByVal type As Object)
+        m_Database = db : Name = source
+        m_Table = db.TableDefs.Find(source)?.Name
+        Me.Type = If(type, If(m_Table Is Nothing, 2, 1))
+        Load("")
+    End Sub
+
+    Private Sub Load(ByVal orderBy As String)
+        Dim isTable = m_Table IsNot Nothing
+        Dim r = m_Database.Query(If(isTable, "SELECT rowid, * FROM " & Q(m_Table) & orderBy, If(m_Database.QueryDefs.Find(Name) IsNot Nothing, "SELECT * FROM " & Q(Name), Name)))
+        m_Rows = If(isTable, r.Data, r.Data.Select(Function(v, i) New Object() {i}.Concat(v).ToArray()).ToList())
+        Dim skip = If(isTable, 1, 0)
+        Fields.List.Clear()
+        For i = skip To r.Names.Count - 1
+            Dim f As New Field(r.Names(i), Nothing, Nothing) With {.Recordset = Me, .Ordinal = i - skip + 1}
+            f.Declare(r.Types(i))
+            Fields.List.Add(f)
+        Next
+        MoveTo(0)
+    End Sub
+
+    Private Sub MoveTo(ByVal p As Integer)
+        m_Position = p : m_Deleted = False : m_Buffer = Nothing
+        If p >= 0 AndAlso p < m_Rows.Count Then m_Seen = Math.Max(m_Seen, p + 1)
+    End Sub
+
+    Private Function Current() As Object()
+        If m_Deleted OrElse BOF OrElse EOF Then Fail(3021, "No current record.")
+        Return m_Rows(m_Position)
+    End Function
+
+    Friend Function GetValue(ByVal ordinal As Integer) As Object
+        Return If(m_Buffer, Current())(ordinal)
+    End Function
+
+    Friend Sub SetValue(ByVal ordinal As Integer, ByVal value As Object)
+        If m_Buffer Is Nothing Then Fail(3020, "Update or CancelUpdate without AddNew or Edit.")
+        m_Buffer(ordinal) = value
+        If Not m_Changed.Contains(ordinal) Then m_Changed.Add(ordinal)
+    End Sub
+
+    Public ReadOnly Property BOF() As Boolean
+        Get
+            Return Not m_Deleted AndAlso (m_Position < 0 OrElse m_Rows.Count = 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property EOF() As Boolean
+        Get
+            Return Not m_Deleted AndAlso m_Position >= m_Rows.Count
+        End Get
+    End Property
+
+    Public ReadOnly Property NoMatch() As Boolean
+        Get
+            Return m_NoMatch
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A table-type recordset knows all its records; a dynaset or snapshot those visited so far.
+    ''' </summary>
+    Public ReadOnly Property RecordCount() As Integer
+        Get
+            Return If(Type = 1, m_Rows.Count, m_Seen)
+        End Get
+    End Property
+
+    Public ReadOnly Property Updatable() As Boolean
+        Get
+            Return m_Table IsNot Nothing AndAlso Type <> 4 AndAlso Not m_Database.IsReadOnly
+        End Get
+    End Property
+
+    Public Sub MoveFirst()
+        If m_Rows.Count = 0 Then Fail(3021, "No current record.")
+        MoveTo(0)
+    End Sub
+
+    Public Sub MoveLast()
+        If m_Rows.Count = 0 Then Fail(3021, "No current record.")
+        MoveTo(m_Rows.Count - 1)
+    End Sub
+
+    Public Sub MoveNext()
+        If EOF Then Fail(3021, "No current record.")
+        MoveTo(m_Position + If(m_Deleted, 0, 1))
+    End Sub
+
+    Public Sub MovePrevious()
+        If BOF Then Fail(3021, "No current record.")
+        MoveTo(m_Position - 1)
+    End Sub
+
+    Public Property Bookmark() As Byte()
+        Get
+            Return BitConverter.GetBytes(CLng(Current()(0)))
+        End Get
+        Set(ByVal value As Byte())
+            MoveTo(m_Rows.FindIndex(Function(r) CLng(r(0)) = BitConverter.ToInt64(value, 0)))
+        End Set
+    End Property
+
+    Public ReadOnly Property LastModified() As Byte()
+        Get
+            Return BitConverter.GetBytes(CLng(m_LastModified))
+        End Get
+    End Property
+
+    Public Property Index() As String
+        Get
+            Return m_Index
+        End Get
+        Set(ByVal value As String)
+            If Type <> 1 Then Fail(3251, "Operation is not supported for this type of object.")
+            Dim idx = m_Database.TableDefs(m_Table).Indexes(value)
+            m_Index = idx.Name
+            Load(" ORDER BY " & String.Join(", ", idx.Fields.List.Select(Function(f) Q(f.Name))))
+        End Set
+    End Property
+
+    Public Sub Seek(ByVal Comparison As String, ParamArray Keys() As Object)
+        If Type <> 1 OrElse m_Index Is Nothing Then Fail(3251, "Operation is not supported for this type of object.")
+        Dim cols = m_Database.TableDefs(m_Table).Indexes(m_Index).Fields.List.Select(Function(f) Fields(f.Name).Ordinal).ToArray()
+        Dim keyCount = Math.Min(cols.Length, Keys.TakeWhile(Function(k) k IsNot Nothing).Count())
+        Dim hits = Enumerable.Range(0, m_Rows.Count).Where(
+            Function(i)
+                Dim c = 0
+                For k = 0 To keyCount - 1
+                    c = Compare(m_Rows(i)(cols(k)), Keys(k))
+                    If c <> 0 Then Exit For
+                Next
+                Return (c = 0 And Comparison.Contains("=")) Or (c > 0 And Comparison.StartsWith(">")) Or (c < 0 And Comparison.StartsWith("<"))
+            End Function).DefaultIfEmpty(-1)
+        Found(If(Comparison.StartsWith("<"), hits.Last(), hits.First()))
+    End Sub
+
+    Private Shared Function Compare(ByVal a As Object, ByVal b As Object) As Integer
+        If IsDBNull(a) Then Return -1
+        If TypeOf a Is String Then Return String.Compare(a, CStr(b), True)
+        Return Comparer.Default.Compare(a, Convert.ChangeType(b, a.GetType()))
+    End Function
+
+    ''' <summary>
+    ''' The criteria (Jet's WHERE syntax) are tried by SQLite on each row, whose values go in as
+    ''' parameters.
+    ''' </summary>
+    Public Sub FindFirst(ByVal Criteria As String)
+        Dim sql = "SELECT 1 FROM (SELECT " & String.Join(", ", Fields.List.Select(Function(f, i) "@p" & i & " AS " & Q(f.Name))) & ") WHERE " & Criteria
+        Found(m_Rows.FindIndex(Function(r) m_Database.Query(sql, r.Skip(1).ToArray()).Data.Count > 0))
+    End Sub
+
+    Private Sub Found(ByVal p As Integer)
+        m_NoMatch = p < 0
+        If Not m_NoMatch Then MoveTo(p)
+    End Sub
+
+    Private Sub CheckUpdatable()
+        If Not Updatable Then Fail(3027, "Cannot update. Database or object is read-only.")
+    End Sub
+
+    Public Sub AddNew()
+        CheckUpdatable()
+        m_Buffer = New Object(Fields.Count) {}
+        m_Adding = True
+        m_Changed.Clear()
+    End Sub
+
+    Public Sub Edit()
+        CheckUpdatable()
+        m_Buffer = Current().Clone()
+        m_Adding = False
+        m_Changed.Clear()
+    End Sub
+
+    Public Sub Update(Optional ByVal UpdateType As Integer = 1, Optional ByVal Force As Boolean = False)
+        If m_Buffer Is Nothing Then Fail(3020, "Update or CancelUpdate without AddNew or Edit.")
+        Dim names = m_Changed.Select(Function(c) Q(Fields.List(c - 1).Name)).ToArray()
+        Dim args = m_Changed.Select(Function(c) m_Buffer(c)).ToList()
+        Dim params = Enumerable.Range(0, names.Length).Select(Function(i) "@p" & i).ToArray()
+        Dim id As Object
+        If m_Adding Then
+            m_Database.Run("INSERT INTO " & Q(m_Table) & If(names.Length = 0, " DEFAULT VALUES", " (" & String.Join(", ", names) & ") VALUES (" & String.Join(", ", params) & ")"), args.ToArray())
+            id = m_Database.Query("SELECT last_insert_rowid()").Data(0)(0)
+        Else
+            id = m_Rows(m_Position)(0)
+            args.Add(id)
+            If names.Length > 0 Then m_Database.Run("UPDATE " & Q(m_Table) & " SET " & String.Join(", ", names.Select(Function(n, i) n & " = " & params(i))) & " WHERE rowid = @p" & names.Length, args.ToArray())
+        End If
+        Dim row = m_Database.Query("SELECT rowid, * FROM " & Q(m_Table) & " WHERE rowid = @p0", id).Data(0)
+        If m_Adding Then m_Rows.Add(row) Else m_Rows(m_Position) = row
+        m_LastModified = id
+        m_Buffer = Nothing
+    End Sub
+
+    Public Sub Delete()
+        CheckUpdatable()
+        m_Database.Run("DELETE FROM " & Q(m_Table) & " WHERE rowid = @p0", Current()(0))
+        m_Rows.RemoveAt(m_Position)
+        m_Deleted = True
+    End Sub
+
+    Public Sub Close()
+        m_Database.Recordsets.List.Remove(Me)
+    End Sub
+End Class
+
+End Namespace
