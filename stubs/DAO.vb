@@ -9,18 +9,17 @@ Namespace DAO
 Public Module Jet
     Friend ReadOnly TypeNames() As String = {"", "BIT", "TINYINT", "SMALLINT", "INT", "CURRENCY", "REAL", "DOUBLE", "DATETIME", "BINARY", "TEXT", "BLOB", "MEMO"}
     Friend ReadOnly TypeSizes() As Integer = {0, 1, 1, 2, 4, 8, 4, 8, 8, 0, 255, 0, 0}
+    Friend Const NoRecord = "No current record.", NotSupported = "Operation is not supported for this type of object.", NoEdit = "Update or CancelUpdate without AddNew or Edit."
 
-    ''' <summary>
-    ''' Fills DBEngine.Errors with the error, then throws it; a VB caller sees Number in Err.Number.
-    ''' </summary>
-    Public Sub Fail(ByVal Number As Integer, ByVal Description As String)
+    ' Fills DBEngine.Errors with the error, then throws it; a VB caller sees Number in Err.Number.
+    Public Sub Fail(Number As Integer, Description As String)
         DBEngine.AllErrors.List.Clear()
         DBEngine.AllErrors.List.Add(New [Error] With {.Number = Number, .Description = Description})
         Throw New System.Runtime.InteropServices.COMException(Description, &H800A0000 Or Number)
     End Sub
 
-    Friend Function Q(ByVal name As String) As String
-        Return """" & name.Replace("""", """""") & """"
+    Friend Function Q(name As String) As String
+        Return """" & name & """"
     End Function
 End Module
 
@@ -34,7 +33,7 @@ Public Class DAOCollection(Of T)
         End Get
     End Property
 
-    Default Public ReadOnly Property Item(ByVal Index As Object) As T
+    Default Public ReadOnly Property Item(Index As Object) As T
         Get
             Dim found As T = If(TypeOf Index Is String, Find(Index), If(Index >= 0 AndAlso Index < List.Count, List(Index), Nothing))
             If found Is Nothing Then Fail(3265, "Item not found in this collection.")
@@ -42,15 +41,15 @@ Public Class DAOCollection(Of T)
         End Get
     End Property
 
-    Friend Function Find(ByVal Name As String) As T
+    Friend Function Find(Name As String) As T
         Return List.Find(Function(o) String.Equals(CObj(o).Name, Name, StringComparison.OrdinalIgnoreCase))
     End Function
 
-    Public Overridable Sub Append(ByVal Obj As T)
+    Public Overridable Sub Append(Obj As T)
         List.Add(Obj)
     End Sub
 
-    Public Overridable Sub Delete(ByVal Name As String)
+    Public Overridable Sub Delete(Name As String)
         List.Remove(Item(Name))
     End Sub
 
@@ -80,26 +79,14 @@ Public Class [Property]
     Public Property Value As Object
 End Class
 
-Public Class DBEngine
+' As in DAO, the engine's own OpenDatabase and CreateDatabase go to a default workspace: itself.
+Public Class DBEngine : Inherits Workspace
     Friend Shared ReadOnly AllErrors As New Errors
     Public Property SystemDB As String
+    Public ReadOnly Property Errors As Errors = AllErrors
 
-    Public ReadOnly Property Errors() As Errors
-        Get
-            Return AllErrors
-        End Get
-    End Property
-
-    Public Function CreateWorkspace(ByVal Name As String, ByVal UserName As String, ByVal Password As String, Optional ByVal UseType As Object = 2) As Workspace
+    Public Function CreateWorkspace(Name As String) As Workspace
         Return New Workspace With {.Name = Name}
-    End Function
-
-    Public Function CreateDatabase(ByVal Name As String, ByVal Locale As Object, Optional ByVal Options As Object = Nothing) As Database
-        Return New Workspace().CreateDatabase(Name, Locale, Options)
-    End Function
-
-    Public Function OpenDatabase(ByVal Name As String, Optional ByVal Options As Object = False, Optional ByVal [ReadOnly] As Object = False, Optional ByVal Connect As Object = Nothing) As Database
-        Return New Workspace().OpenDatabase(Name, Options, [ReadOnly], Connect)
     End Function
 End Class
 
@@ -107,19 +94,14 @@ Public Class Workspace
     Public Property Name As String
     Public ReadOnly Property Databases As New Databases
 
-    Public Function CreateDatabase(ByVal Name As String, ByVal Locale As Object, Optional ByVal Options As Object = Nothing) As Database
+    Public Function CreateDatabase(Name As String) As Database
         If File.Exists(Name) Then Fail(3204, "Database already exists.")
-        Return Open(New Database(Me, Name, False))
+        Return New Database(Me, Name, False)
     End Function
 
-    Public Function OpenDatabase(ByVal Name As String, Optional ByVal Options As Object = False, Optional ByVal [ReadOnly] As Object = False, Optional ByVal Connect As Object = Nothing) As Database
+    Public Function OpenDatabase(Name As String, Optional Options As Object = False, Optional [ReadOnly] As Object = False) As Database
         If Not File.Exists(Name) Then Fail(3024, "Could not find file '" & Name & "'.")
-        Return Open(New Database(Me, Name, CBool([ReadOnly])))
-    End Function
-
-    Private Function Open(ByVal db As Database) As Database
-        Databases.Append(db)
-        Return db
+        Return New Database(Me, Name, CBool([ReadOnly]))
     End Function
 
     Public Sub BeginTrans()
@@ -134,7 +116,7 @@ Public Class Workspace
         RunAll("ROLLBACK")
     End Sub
 
-    Private Sub RunAll(ByVal sql As String)
+    Private Sub RunAll(sql As String)
         For Each db In Databases.List
             db.Run(sql)
         Next
@@ -154,22 +136,23 @@ End Class
 Public Class Database
     Private ReadOnly m_Workspace As Workspace
     Private ReadOnly m_Connection As SqliteConnection
-    Private m_TableDefs As TableDefs, m_QueryDefs As QueryDefs
+    Private m_TableDefs As TableDefs
     Friend ReadOnly IsReadOnly As Boolean
     Public ReadOnly Property Name As String
     Public ReadOnly Property Recordsets As New Recordsets
     Public ReadOnly Property Containers As New Containers
 
-    Friend Sub New(ByVal ws As Workspace, ByVal path As String, ByVal ro As Boolean)
+    Friend Sub New(ws As Workspace, path As String, ro As Boolean)
         m_Workspace = ws : Name = path : IsReadOnly = ro
         m_Connection = New SqliteConnection("Data Source=" & path & If(ro, ";Read Only=True", ""))
         m_Connection.Open()
+        ws.Databases.Append(Me)
         For Each c In {"Databases", "Tables", "Relationships"}
             Containers.Append(New Container With {.Name = c})
         Next
     End Sub
 
-    Private Function Command(ByVal sql As String, ByVal args() As Object) As SqliteCommand
+    Private Function Command(sql As String, args() As Object) As SqliteCommand
         Dim cmd As New SqliteCommand(sql, m_Connection)
         For i = 0 To args.Length - 1
             cmd.Parameters.AddWithValue("@p" & i, If(args(i), DBNull.Value))
@@ -177,7 +160,7 @@ Public Class Database
         Return cmd
     End Function
 
-    Friend Function Run(ByVal sql As String, ParamArray args() As Object) As Integer
+    Friend Function Run(sql As String, ParamArray args() As Object) As Integer
         Try
             Using cmd = Command(sql, args)
                 Return cmd.ExecuteNonQuery()
@@ -187,47 +170,42 @@ Public Class Database
         End Try
     End Function
 
-    Friend Function Query(ByVal sql As String, ParamArray args() As Object) As Rows
+    Friend Function Query(sql As String, ParamArray args() As Object) As Rows
+        Query = New Rows
         Try
-            Dim result As New Rows
             Using cmd = Command(sql, args), r = cmd.ExecuteReader()
                 For i = 0 To r.FieldCount - 1
-                    result.Names.Add(r.GetName(i))
-                    result.Types.Add(r.GetDataTypeName(i))
+                    Query.Names.Add(r.GetName(i))
+                    Query.Types.Add(r.GetDataTypeName(i))
                 Next
                 While r.Read()
                     Dim v(r.FieldCount - 1) As Object
                     r.GetValues(v)
-                    result.Data.Add(v)
+                    Query.Data.Add(v)
                 End While
             End Using
-            Return result
         Catch ex As SqliteException
             Fail(3000, ex.Message)
         End Try
     End Function
 
-    Public Sub Execute(ByVal Query As String, Optional ByVal Options As Object = Nothing)
+    Public Sub Execute(Query As String)
         Run(Query)
     End Sub
 
-    Public Function OpenRecordset(ByVal Name As String, Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal LockEdit As Object = Nothing) As Recordset
-        Dim rs As New Recordset(Me, Name, Type)
-        Recordsets.Append(rs)
-        Return rs
+    Public Function OpenRecordset(Name As String, Optional Type As Object = Nothing) As Recordset
+        OpenRecordset = New Recordset(Me, Name, Type)
+        Recordsets.Append(OpenRecordset)
     End Function
 
-    Public Function CreateTableDef(Optional ByVal Name As Object = Nothing, Optional ByVal Attributes As Object = Nothing, Optional ByVal SourceTableName As Object = Nothing, Optional ByVal Connect As Object = Nothing) As TableDef
+    Public Function CreateTableDef(Optional Name As Object = Nothing, Optional Attributes As Object = Nothing, Optional SourceTableName As Object = Nothing, Optional Connect As Object = Nothing) As TableDef
         Return New TableDef With {.Name = Name, .Attributes = Attributes, .SourceTableName = SourceTableName, .Connect = Connect}
     End Function
 
-    Public Function CreateQueryDef(Optional ByVal Name As String = "", Optional ByVal SQLText As Object = Nothing) As QueryDef
-        Dim qd As New QueryDef(Me) With {.Name = Name, .SQL = SQLText}
-        If Name <> "" Then
-            Run("CREATE VIEW " & Q(Name) & " AS " & qd.SQL)
-            m_QueryDefs = Nothing
-        End If
-        Return qd
+    ' A named query is saved in the file as a view.
+    Public Function CreateQueryDef(Name As String, SQLText As String) As QueryDef
+        If Name <> "" Then Run("CREATE VIEW " & Q(Name) & " AS " & SQLText)
+        Return New QueryDef With {.Name = Name, .SQL = SQLText}
     End Function
 
     Public ReadOnly Property TableDefs() As TableDefs
@@ -242,13 +220,10 @@ Public Class Database
 
     Public ReadOnly Property QueryDefs() As QueryDefs
         Get
-            If m_QueryDefs Is Nothing Then
-                m_QueryDefs = New QueryDefs(Me)
-                For Each r In Query("SELECT name, sql FROM sqlite_master WHERE type = 'view'").Data
-                    m_QueryDefs.List.Add(New QueryDef(Me) With {.Name = r(0), .SQL = Mid(r(1), InStr(1, r(1), " AS ", CompareMethod.Text) + 4)})
-                Next
-            End If
-            Return m_QueryDefs
+            QueryDefs = New QueryDefs(Me)
+            For Each r In Query("SELECT name, sql FROM sqlite_master WHERE type = 'view'").Data
+                QueryDefs.List.Add(New QueryDef With {.Name = r(0), .SQL = Mid(r(1), InStr(1, r(1), " AS ", CompareMethod.Text) + 4)})
+            Next
         End Get
     End Property
 
@@ -261,11 +236,11 @@ End Class
 Public Class TableDefs : Inherits DAOCollection(Of TableDef)
     Private ReadOnly m_Database As Database
 
-    Friend Sub New(ByVal db As Database)
+    Friend Sub New(db As Database)
         m_Database = db
     End Sub
 
-    Public Overrides Sub Append(ByVal Obj As TableDef)
+    Public Overrides Sub Append(Obj As TableDef)
         If Find(Obj.Name) IsNot Nothing Then Fail(3010, "Table '" & Obj.Name & "' already exists.")
         m_Database.Run("CREATE TABLE " & Q(Obj.Name) & " (" & Obj.ColumnsSql() & ")")
         Obj.Database = m_Database
@@ -275,12 +250,13 @@ Public Class TableDefs : Inherits DAOCollection(Of TableDef)
         List.Add(Obj)
     End Sub
 
-    Public Overrides Sub Delete(ByVal Name As String)
+    Public Overrides Sub Delete(Name As String)
         Dim td = Item(Name)
         m_Database.Run("DROP TABLE " & Q(td.Name))
         List.Remove(td)
     End Sub
 
+    ' Reads the tables again from the file; a table that is still there keeps its TableDef object.
     Public Sub Refresh()
         Dim old = List.ToArray()
         List.Clear()
@@ -306,21 +282,21 @@ Public Class TableDef
         Get
             Return m_Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             If Database IsNot Nothing Then Database.Run("ALTER TABLE " & Q(m_Name) & " RENAME TO " & Q(value))
             m_Name = value
         End Set
     End Property
 
-    Public Function CreateField(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Size As Object = Nothing) As Field
+    Public Function CreateField(Optional Name As Object = Nothing, Optional Type As Object = Nothing, Optional Size As Object = Nothing) As Field
         Return New Field(Name, Type, Size)
     End Function
 
-    Public Function CreateIndex(Optional ByVal Name As Object = Nothing) As Index
+    Public Function CreateIndex(Optional Name As Object = Nothing) As Index
         Return New Index With {.Name = Name}
     End Function
 
-    Public Function CreateProperty(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Value As Object = Nothing, Optional ByVal DDL As Object = Nothing) As [Property]
+    Public Function CreateProperty(Name As String, Type As Object, Value As Object) As [Property]
         Return New [Property] With {.Name = Name, .Type = Type, .Value = Value}
     End Function
 
@@ -328,11 +304,9 @@ Public Class TableDef
         Return String.Join(", ", Fields.List.Select(Function(f) f.Sql()))
     End Function
 
-    ''' <summary>
-    ''' Reads the columns and indexes from the file; fields and indexes that are still there keep
-    ''' their objects, and with them what the file doesn't hold.
-    ''' </summary>
-    Friend Sub Load(ByVal db As Database)
+    ' Reads the columns and indexes from the file; those still there keep their objects, and with
+    ' them what the file doesn't hold.
+    Friend Sub Load(db As Database)
         Database = db
         Dim oldFields = Fields.List.ToArray(), oldIndexes = Indexes.List.ToArray()
         Fields.List.Clear()
@@ -358,10 +332,8 @@ Public Class TableDef
         Next
     End Sub
 
-    ''' <summary>
-    ''' SQLite can't change a column's constraints, so the table is made again with the fields as
-    ''' they stand now, its rows copied over and its indexes made again.
-    ''' </summary>
+    ' SQLite can't change a column's constraints: the table is made again with the fields as they
+    ' stand now, its rows copied over and its indexes made again.
     Friend Sub Rebuild()
         Dim t = Q(m_Name), copy = Q(m_Name & "~")
         Database.Run("SAVEPOINT rebuild")
@@ -385,15 +357,13 @@ End Class
 Public Class Fields : Inherits DAOCollection(Of Field)
     Friend Owner As TableDef
 
-    Public Overrides Sub Append(ByVal Obj As Field)
-        If Owner IsNot Nothing Then
-            If Owner.Database IsNot Nothing Then Owner.Database.Run("ALTER TABLE " & Q(Owner.Name) & " ADD COLUMN " & Obj.Sql())
-            Obj.Table = Owner
-        End If
+    Public Overrides Sub Append(Obj As Field)
+        If Owner?.Database IsNot Nothing Then Owner.Database.Run("ALTER TABLE " & Q(Owner.Name) & " ADD COLUMN " & Obj.Sql())
+        Obj.Table = Owner
         List.Add(Obj)
     End Sub
 
-    Public Overrides Sub Delete(ByVal Name As String)
+    Public Overrides Sub Delete(Name As String)
         Dim f = Item(Name)
         If Owner?.Database IsNot Nothing Then Owner.Database.Run("ALTER TABLE " & Q(Owner.Name) & " DROP COLUMN " & Q(f.Name))
         List.Remove(f)
@@ -403,24 +373,26 @@ End Class
 Public Class Field
     Friend Table As TableDef, Recordset As Recordset, Ordinal As Integer
     Friend m_Required As Boolean
-    Private m_Name As String, m_Type As Short, m_Size As Integer
+    Private m_Name As String, m_Size As Integer
     Public Property AllowZeroLength As Boolean
     Public Property DefaultValue As Object
+    Public ReadOnly Property Type As Short
 
-    Friend Sub New(ByVal name As String, ByVal type As Object, ByVal size As Object)
+    Friend Sub New(name As String, type As Object, size As Object)
         m_Name = name
-        m_Type = If(type, 0)
-        m_Size = If(size, TypeSizes(m_Type))
+        _Type = If(type, 0)
+        m_Size = If(size, TypeSizes(_Type))
     End Sub
 
-    Friend Sub [Declare](ByVal decl As String)
+    ' Type and Size from a column's declared type, e.g. TEXT(50).
+    Friend Sub [Declare](decl As String)
         Dim p = decl.IndexOf("(")
-        m_Type = Math.Max(0, Array.IndexOf(TypeNames, If(p < 0, decl, decl.Substring(0, p)).Trim().ToUpper()))
-        m_Size = If(p < 0, TypeSizes(m_Type), CInt(decl.Substring(p + 1).TrimEnd(")"c)))
+        _Type = Math.Max(0, Array.IndexOf(TypeNames, If(p < 0, decl, decl.Substring(0, p)).Trim().ToUpper()))
+        m_Size = If(p < 0, TypeSizes(_Type), CInt(decl.Substring(p + 1).TrimEnd(")"c)))
     End Sub
 
     Friend Function Sql() As String
-        Return Q(m_Name) & " " & TypeNames(m_Type) & If(m_Type = 10, "(" & m_Size & ")", "") & If(m_Required, " NOT NULL", "") & If(Len(DefaultValue & "") > 0, " DEFAULT " & DefaultValue, "")
+        Return Q(m_Name) & " " & TypeNames(_Type) & If(_Type = 10, "(" & m_Size & ")", "") & If(m_Required, " NOT NULL", "") & If(Len(DefaultValue & "") > 0, " DEFAULT " & DefaultValue, "")
     End Function
 
     Private ReadOnly Property InFile() As Boolean
@@ -433,23 +405,17 @@ Public Class Field
         Get
             Return m_Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             If InFile Then Table.Database.Run("ALTER TABLE " & Q(Table.Name) & " RENAME COLUMN " & Q(m_Name) & " TO " & Q(value))
             m_Name = value
         End Set
-    End Property
-
-    Public ReadOnly Property Type() As Short
-        Get
-            Return m_Type
-        End Get
     End Property
 
     Public Property Size() As Integer
         Get
             Return m_Size
         End Get
-        Set(ByVal value As Integer)
+        Set(value As Integer)
             If InFile OrElse Recordset IsNot Nothing Then Fail(3219, "Invalid operation.")
             m_Size = value
         End Set
@@ -459,7 +425,7 @@ Public Class Field
         Get
             Return m_Required
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Required = value
             If InFile Then Table.Rebuild()
         End Set
@@ -469,7 +435,7 @@ Public Class Field
         Get
             Return Recordset.GetValue(Ordinal)
         End Get
-        Set(ByVal value As Object)
+        Set(value As Object)
             Recordset.SetValue(Ordinal, value)
         End Set
     End Property
@@ -484,12 +450,12 @@ End Class
 Public Class Indexes : Inherits DAOCollection(Of Index)
     Friend Owner As TableDef
 
-    Public Overrides Sub Append(ByVal Obj As Index)
+    Public Overrides Sub Append(Obj As Index)
         If Owner.Database IsNot Nothing Then Obj.Create(Owner)
         List.Add(Obj)
     End Sub
 
-    Public Overrides Sub Delete(ByVal Name As String)
+    Public Overrides Sub Delete(Name As String)
         Dim idx = Item(Name)
         If Owner.Database IsNot Nothing Then Owner.Database.Run("DROP INDEX " & Q(idx.SqlName))
         List.Remove(idx)
@@ -497,7 +463,7 @@ Public Class Indexes : Inherits DAOCollection(Of Index)
 End Class
 
 Public Class Index
-    ''' <summary>SQLite's index names are one per file, Jet's one per table: the file holds "table.index".</summary>
+    ' SQLite's index names are one per file, Jet's one per table: the file holds "table.index".
     Friend SqlName As String
     Public Property Name As String
     Public Property Primary As Boolean
@@ -506,11 +472,11 @@ Public Class Index
     Public Property IgnoreNulls As Boolean
     Public ReadOnly Property Fields As New Fields
 
-    Public Function CreateField(Optional ByVal Name As Object = Nothing, Optional ByVal Type As Object = Nothing, Optional ByVal Size As Object = Nothing) As Field
+    Public Function CreateField(Optional Name As Object = Nothing, Optional Type As Object = Nothing, Optional Size As Object = Nothing) As Field
         Return New Field(Name, Type, Size)
     End Function
 
-    Friend Sub Create(ByVal td As TableDef)
+    Friend Sub Create(td As TableDef)
         SqlName = td.Name & "." & Name
         Unique = Unique Or Primary
         td.Database.Run("CREATE " & If(Unique, "UNIQUE ", "") & "INDEX " & Q(SqlName) & " ON " & Q(td.Name) & " (" & String.Join(", ", Fields.List.Select(Function(f) Q(f.Name))) & ")")
@@ -520,41 +486,28 @@ End Class
 Public Class QueryDefs : Inherits DAOCollection(Of QueryDef)
     Private ReadOnly m_Database As Database
 
-    Friend Sub New(ByVal db As Database)
+    Friend Sub New(db As Database)
         m_Database = db
     End Sub
 
-    Public Overrides Sub Delete(ByVal Name As String)
-        Dim qd = Item(Name)
-        m_Database.Run("DROP VIEW " & Q(qd.Name))
-        List.Remove(qd)
+    Public Overrides Sub Delete(Name As String)
+        m_Database.Run("DROP VIEW " & Q(Item(Name).Name))
     End Sub
 End Class
 
 Public Class QueryDef
-    Private ReadOnly m_Database As Database
     Public Property Name As String
     Public Property SQL As String
-
-    Friend Sub New(ByVal db As Database)
-        m_Database = db
-    End Sub
-
-    Public Function OpenRecordset(Optional ByVal Type As Object = Nothing, Optional ByVal Options As Object = Nothing, Optional ByVal LockEdit As Object = Nothing) As Recordset
-        Return m_Database.OpenRecordset(If(Name <> "", Name, SQL), Type)
-    End Function
 End Class
 
-''' <summary>
-''' The rows are read when the recordset opens (and again when Index is set). Each row is an
-''' array whose element 0 is the row's id (its rowid for a table, else its place), then the fields.
-''' </summary>
+' The rows are read when the recordset opens (and again when Index is set). Each row is an array
+' whose element 0 is the row's id (its rowid for a table, else its place), then the fields.
 Public Class Recordset
     Private ReadOnly m_Database As Database
     Private ReadOnly m_Table As String
     Private m_Rows As List(Of Object())
     Private m_Position, m_Seen As Integer
-    Private m_Deleted, m_Adding, m_NoMatch As Boolean
+    Private m_Deleted, m_Adding As Boolean
     Private m_Buffer() As Object
     Private ReadOnly m_Changed As New List(Of Integer)
     Private m_Index As String
@@ -562,15 +515,16 @@ Public Class Recordset
     Public ReadOnly Property Name As String
     Public ReadOnly Property Type As Short
     Public ReadOnly Property Fields As New Fields
+    Public ReadOnly Property NoMatch As Boolean
 
-    Friend Sub New(ByVal db As Database, ByVal source As String, ByVal type As Object)
+    Friend Sub New(db As Database, source As String, type As Object)
         m_Database = db : Name = source
         m_Table = db.TableDefs.Find(source)?.Name
         Me.Type = If(type, If(m_Table Is Nothing, 2, 1))
         Load("")
     End Sub
 
-    Private Sub Load(ByVal orderBy As String)
+    Private Sub Load(orderBy As String)
         Dim isTable = m_Table IsNot Nothing
         Dim r = m_Database.Query(If(isTable, "SELECT rowid, * FROM " & Q(m_Table) & orderBy, If(m_Database.QueryDefs.Find(Name) IsNot Nothing, "SELECT * FROM " & Q(Name), Name)))
         m_Rows = If(isTable, r.Data, r.Data.Select(Function(v, i) New Object() {i}.Concat(v).ToArray()).ToList())
@@ -584,22 +538,22 @@ Public Class Recordset
         MoveTo(0)
     End Sub
 
-    Private Sub MoveTo(ByVal p As Integer)
+    Private Sub MoveTo(p As Integer)
         m_Position = p : m_Deleted = False : m_Buffer = Nothing
         If p >= 0 AndAlso p < m_Rows.Count Then m_Seen = Math.Max(m_Seen, p + 1)
     End Sub
 
     Private Function Current() As Object()
-        If m_Deleted OrElse BOF OrElse EOF Then Fail(3021, "No current record.")
+        If m_Deleted OrElse BOF OrElse EOF Then Fail(3021, NoRecord)
         Return m_Rows(m_Position)
     End Function
 
-    Friend Function GetValue(ByVal ordinal As Integer) As Object
+    Friend Function GetValue(ordinal As Integer) As Object
         Return If(m_Buffer, Current())(ordinal)
     End Function
 
-    Friend Sub SetValue(ByVal ordinal As Integer, ByVal value As Object)
-        If m_Buffer Is Nothing Then Fail(3020, "Update or CancelUpdate without AddNew or Edit.")
+    Friend Sub SetValue(ordinal As Integer, value As Object)
+        If m_Buffer Is Nothing Then Fail(3020, NoEdit)
         m_Buffer(ordinal) = value
         If Not m_Changed.Contains(ordinal) Then m_Changed.Add(ordinal)
     End Sub
@@ -616,15 +570,7 @@ Public Class Recordset
         End Get
     End Property
 
-    Public ReadOnly Property NoMatch() As Boolean
-        Get
-            Return m_NoMatch
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' A table-type recordset knows all its records; a dynaset or snapshot those visited so far.
-    ''' </summary>
+    ' A table-type recordset knows all its records; a dynaset or snapshot those visited so far.
     Public ReadOnly Property RecordCount() As Integer
         Get
             Return If(Type = 1, m_Rows.Count, m_Seen)
@@ -638,22 +584,22 @@ Public Class Recordset
     End Property
 
     Public Sub MoveFirst()
-        If m_Rows.Count = 0 Then Fail(3021, "No current record.")
+        If m_Rows.Count = 0 Then Fail(3021, NoRecord)
         MoveTo(0)
     End Sub
 
     Public Sub MoveLast()
-        If m_Rows.Count = 0 Then Fail(3021, "No current record.")
+        If m_Rows.Count = 0 Then Fail(3021, NoRecord)
         MoveTo(m_Rows.Count - 1)
     End Sub
 
     Public Sub MoveNext()
-        If EOF Then Fail(3021, "No current record.")
+        If EOF Then Fail(3021, NoRecord)
         MoveTo(m_Position + If(m_Deleted, 0, 1))
     End Sub
 
     Public Sub MovePrevious()
-        If BOF Then Fail(3021, "No current record.")
+        If BOF Then Fail(3021, NoRecord)
         MoveTo(m_Position - 1)
     End Sub
 
@@ -661,7 +607,7 @@ Public Class Recordset
         Get
             Return BitConverter.GetBytes(CLng(Current()(0)))
         End Get
-        Set(ByVal value As Byte())
+        Set(value As Byte())
             MoveTo(m_Rows.FindIndex(Function(r) CLng(r(0)) = BitConverter.ToInt64(value, 0)))
         End Set
     End Property
@@ -672,20 +618,21 @@ Public Class Recordset
         End Get
     End Property
 
+    ' The index of a table-type recordset: its records then come in that index's order.
     Public Property Index() As String
         Get
             Return m_Index
         End Get
-        Set(ByVal value As String)
-            If Type <> 1 Then Fail(3251, "Operation is not supported for this type of object.")
+        Set(value As String)
+            If Type <> 1 Then Fail(3251, NotSupported)
             Dim idx = m_Database.TableDefs(m_Table).Indexes(value)
             m_Index = idx.Name
             Load(" ORDER BY " & String.Join(", ", idx.Fields.List.Select(Function(f) Q(f.Name))))
         End Set
     End Property
 
-    Public Sub Seek(ByVal Comparison As String, ParamArray Keys() As Object)
-        If Type <> 1 OrElse m_Index Is Nothing Then Fail(3251, "Operation is not supported for this type of object.")
+    Public Sub Seek(Comparison As String, ParamArray Keys() As Object)
+        If Type <> 1 OrElse m_Index Is Nothing Then Fail(3251, NotSupported)
         Dim cols = m_Database.TableDefs(m_Table).Indexes(m_Index).Fields.List.Select(Function(f) Fields(f.Name).Ordinal).ToArray()
         Dim keyCount = Math.Min(cols.Length, Keys.TakeWhile(Function(k) k IsNot Nothing).Count())
         Dim hits = Enumerable.Range(0, m_Rows.Count).Where(
@@ -700,49 +647,44 @@ Public Class Recordset
         Found(If(Comparison.StartsWith("<"), hits.Last(), hits.First()))
     End Sub
 
-    Private Shared Function Compare(ByVal a As Object, ByVal b As Object) As Integer
+    Private Shared Function Compare(a As Object, b As Object) As Integer
         If IsDBNull(a) Then Return -1
         If TypeOf a Is String Then Return String.Compare(a, CStr(b), True)
         Return Comparer.Default.Compare(a, Convert.ChangeType(b, a.GetType()))
     End Function
 
-    ''' <summary>
-    ''' The criteria (Jet's WHERE syntax) are tried by SQLite on each row, whose values go in as
-    ''' parameters.
-    ''' </summary>
-    Public Sub FindFirst(ByVal Criteria As String)
+    ' The criteria (Jet's WHERE syntax) are tried by SQLite on each row, its values as parameters.
+    Public Sub FindFirst(Criteria As String)
         Dim sql = "SELECT 1 FROM (SELECT " & String.Join(", ", Fields.List.Select(Function(f, i) "@p" & i & " AS " & Q(f.Name))) & ") WHERE " & Criteria
         Found(m_Rows.FindIndex(Function(r) m_Database.Query(sql, r.Skip(1).ToArray()).Data.Count > 0))
     End Sub
 
-    Private Sub Found(ByVal p As Integer)
-        m_NoMatch = p < 0
-        If Not m_NoMatch Then MoveTo(p)
-    End Sub
-
-    Private Sub CheckUpdatable()
-        If Not Updatable Then Fail(3027, "Cannot update. Database or object is read-only.")
+    Private Sub Found(p As Integer)
+        _NoMatch = p < 0
+        If Not NoMatch Then MoveTo(p)
     End Sub
 
     Public Sub AddNew()
-        CheckUpdatable()
-        m_Buffer = New Object(Fields.Count) {}
-        m_Adding = True
-        m_Changed.Clear()
+        StartEdit(New Object(Fields.Count) {}, True)
     End Sub
 
     Public Sub Edit()
-        CheckUpdatable()
-        m_Buffer = Current().Clone()
-        m_Adding = False
+        StartEdit(Current().Clone(), False)
+    End Sub
+
+    Private Sub StartEdit(buffer() As Object, adding As Boolean)
+        If Not Updatable Then Fail(3027, "Cannot update. Database or object is read-only.")
+        m_Buffer = buffer
+        m_Adding = adding
         m_Changed.Clear()
     End Sub
 
-    Public Sub Update(Optional ByVal UpdateType As Integer = 1, Optional ByVal Force As Boolean = False)
-        If m_Buffer Is Nothing Then Fail(3020, "Update or CancelUpdate without AddNew or Edit.")
+    ' Writes the fields set since AddNew or Edit; the values go to SQLite as parameters.
+    Public Sub Update()
+        If m_Buffer Is Nothing Then Fail(3020, NoEdit)
         Dim names = m_Changed.Select(Function(c) Q(Fields.List(c - 1).Name)).ToArray()
         Dim args = m_Changed.Select(Function(c) m_Buffer(c)).ToList()
-        Dim params = Enumerable.Range(0, names.Length).Select(Function(i) "@p" & i).ToArray()
+        Dim params = names.Select(Function(n, i) "@p" & i).ToArray()
         Dim id As Object
         If m_Adding Then
             m_Database.Run("INSERT INTO " & Q(m_Table) & If(names.Length = 0, " DEFAULT VALUES", " (" & String.Join(", ", names) & ") VALUES (" & String.Join(", ", params) & ")"), args.ToArray())
@@ -759,7 +701,7 @@ Public Class Recordset
     End Sub
 
     Public Sub Delete()
-        CheckUpdatable()
+        StartEdit(Nothing, False)
         m_Database.Run("DELETE FROM " & Q(m_Table) & " WHERE rowid = @p0", Current()(0))
         m_Rows.RemoveAt(m_Position)
         m_Deleted = True

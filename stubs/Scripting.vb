@@ -4,30 +4,22 @@ Namespace Scripting
     Public Class Dictionary
         Private ReadOnly m_Items As System.Collections.IDictionary = New System.Collections.Specialized.OrderedDictionary()
 
-        Public Sub Add(ByVal Key As Object, ByVal Item As Object)
+        Public Sub Add(Key As Object, Item As Object)
             m_Items.Add(Key, Item)
         End Sub
 
-        Default Public Property Item(ByVal Key As Object) As Object
+        Default Public Property Item(Key As Object) As Object
             Get
                 Return m_Items(Key)
             End Get
-            Set(ByVal value As Object)
+            Set(value As Object)
                 m_Items(Key) = value
             End Set
         End Property
 
-        Public Function Exists(ByVal Key As Object) As Boolean
+        Public Function Exists(Key As Object) As Boolean
             Return m_Items.Contains(Key)
         End Function
-
-        Public Sub Remove(ByVal Key As Object)
-            m_Items.Remove(Key)
-        End Sub
-
-        Public Sub RemoveAll()
-            m_Items.Clear()
-        End Sub
 
         Public ReadOnly Property Count() As Integer
             Get

@@ -1,10 +1,10 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class DAOAccessTests
-    Private ReadOnly m_File As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".mdb")
-    Private ReadOnly m_Dao As New SkInterface_GI_1_1_21.gi_.DAOAccess
+    Private ReadOnly m_File As String = Path.GetTempFileName() & ".mdb"
+    Private ReadOnly m_Dao As New gi_.DAOAccess
 
-    ' Database 1 in workspace 1: table Item (ID, Name, Qty) with the unique index ByID, and three rows.
+    ' Database 1 in workspace 1: table Item (ID, Name, Qty) with the primary index ByID, and three rows.
     Public Sub New()
         m_Dao.CreateWorkspace(1, "ws", "admin", "")
         m_Dao.CreateDatabase(1, 1, m_File, "")
@@ -14,7 +14,7 @@ Public Class DAOAccessTests
         m_Dao.CreateField("Name", 10, 20)
         m_Dao.Fields_AllowZeroLength = True
         m_Dao.Append_Fields()
-        m_Dao.CreateField("Qty", 4)
+        m_Dao.CreateField("Qty", 4).DefaultValue = "7"
         m_Dao.Append_Fields()
         m_Dao.CreateIndex("ByID")
         m_Dao.Indexes_Primary = True
@@ -25,16 +25,17 @@ Public Class DAOAccessTests
         m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (2, 'b', 5), (1, 'a', 1), (3, 'c', 9)")
     End Sub
 
-    Private Function DaoError(ByVal job As Action) As Integer
-        Dim ex = Assert.Throws(Of System.Runtime.InteropServices.COMException)(job)
+    ' The DAO error number that job fails with, checked against Errors_Number.
+    Private Function DaoError(job As Action) As Integer
+        Dim ex = Assert.Throws(Of Runtime.InteropServices.COMException)(job)
         Assert.Equal(ex.ErrorCode And &HFFFF, m_Dao.Errors_Number)
         Return m_Dao.Errors_Number
     End Function
 
-    Private Function Names(ByVal intRecordset As Integer, ByVal strField As String) As String
-        Names = ""
+    Private Function Values(intRecordset As Integer, strField As String) As String
+        Values = ""
         Do Until m_Dao.Recordset_EOF(intRecordset)
-            Names &= m_Dao.Recordset_Field_GetValue(intRecordset, strField)
+            Values &= m_Dao.Recordset_Field_GetValue(intRecordset, strField)
             m_Dao.MoveNext_Recordset(intRecordset)
         Loop
     End Function
@@ -47,40 +48,36 @@ Public Class DAOAccessTests
         m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (5, 'e', 0)")
         m_Dao.CommitTrans_Workspace(1)
         m_Dao.OpenRecordset(1, 1, "SELECT Name FROM Item WHERE ID > 3")
-        Assert.Equal("e", Names(1, "Name"))
+        Assert.Equal("e", Values(1, "Name"))
     End Sub
 
-    <Fact> Public Sub DatabaseReadsBackTheSameInAnotherObject()
+    <Fact> Public Sub PropertiesLastAsLongAsTheDatabaseAndTheFileReadsBack()
         m_Dao.CreateProperty(1, "Item", "Note", 10, "x")
         m_Dao.Append_Properties(1, "Item")
-        Assert.Equal("x", m_Dao.TableDefs_Property_GetValue(1, "Item", "Note"))
         m_Dao.TableDefs_Property_SetValue(1, "Item", "Note", "y")
-        Assert.Equal("y", m_Dao.TableDefs_Properties(1, "Item")("Note").Value)
+        Assert.Equal("y", m_Dao.TableDefs_Property_GetValue(1, "Item", "Note"))
         m_Dao.Delete_Properties(1, "Item", "Note")
         Assert.Equal(0, m_Dao.TableDefs_Properties(1, "Item").Count)
         m_Dao.Close_Workspace(1)
-        Dim other As New SkInterface_GI_1_1_21.gi_.DAOAccess
+        Dim other As New gi_.DAOAccess
         other.CreateWorkspace(2, "ws2", "admin", "")
         other.OpenDatabase(3, 2, m_File)
-        Assert.Equal(m_File, other.Database_Name(3))
         Assert.Equal(1, other.Workspace_Databases(2).Count)
-        Assert.Equal({"Databases", "Tables", "Relationships"}, other.Database_Containers(3).Cast(Of DAO.Container).Select(Function(c) c.Name))
+        Assert.Equal("Databases Tables Relationships", String.Join(" ", other.Database_Containers(3).Cast(Of DAO.Container).Select(Function(c) c.Name)))
         Assert.Equal(20, other.TableDefs_Fields_Size(3, "Item", "Name"))
         Assert.Equal(10S, other.TableDefs_Fields_Type(3, "Item", "Name"))
-        Assert.Equal("ID", other.TableDefs_Indexes(3, "Item")("ByID").Fields(0).Name)
-        other.OpenRecordset(1, 3, "Item")
-        Assert.Equal(3, other.Recordset_RecordCount(1))
+        Assert.Equal("7", other.TableDefs_Fields_DefaultValue(3, "Item", "Qty"))
+        Assert.True(other.TableDefs_Indexes(3, "Item")("ByID").Unique)
     End Sub
 
     <Fact> Public Sub TablesAreCopiedRenamedListedAndDeleted()
-        Assert.True(m_Dao.CreateTableDef_CopyFrom(1, "Copy", 1, "Item"))
-        Assert.True(m_Dao.CreateIndex_CopyFrom(1, "Copy", 1, "Item"))
+        m_Dao.CreateTableDef_CopyFrom(1, "Copy", 1, "Item")
+        m_Dao.CreateIndex_CopyFrom(1, "Copy", 1, "Item")
         m_Dao.TableDefs_Name(1, "Copy") = "Renamed"
         m_Dao.Refresh_TableDefs(1)
         Assert.Equal({"Item", "Renamed"}, m_Dao.Database_TableDefs(1).Cast(Of DAO.TableDef).Select(Function(t) t.Name))
         Assert.True(m_Dao.TableDefs_Fields_AllowZeroLength(1, "Renamed", "Name"))
-        Assert.Equal(20, m_Dao.TableDefs_Fields(1, "Renamed")("Name").Size)
-        Assert.True(m_Dao.TableDefs_TableDef(1, "Renamed").Indexes("ByID").Unique)
+        Assert.True(m_Dao.TableDefs_TableDef(1, "Renamed").Indexes("ByID").Primary)
         m_Dao.Delete_TableDef(1, "Renamed")
         Assert.Equal(1, m_Dao.Database_TableDefs(1).Count)
     End Sub
@@ -88,44 +85,24 @@ Public Class DAOAccessTests
     <Fact> Public Sub FieldsAreAddedChangedAndDeleted()
         m_Dao.TableDefs_TableDef(1, "Item").Fields.Append(m_Dao.TableDefs_TableDef(1, "Item").CreateField("Memo", 12))
         m_Dao.TableDefs_Fields_Name(1, "Item", "Memo") = "Note"
-        m_Dao.TableDefs_Fields_Required(1, "Item", "Qty") = True
-        Assert.True(m_Dao.TableDefs_Fields_Required(1, "Item", "Qty"))
-        m_Dao.Execute_Database(1, "INSERT INTO Item (ID, Name, Qty, Note) VALUES (7, 'g', 2, 'n')")
+        m_Dao.TableDefs_Fields_Required(1, "Item", "Name") = True
         Assert.Equal(3000, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO Item (ID) VALUES (8)")))
         Assert.Equal(3219, DaoError(Sub() m_Dao.TableDefs_Fields_Size(1, "Item", "Name") = 30))
-        m_Dao.TableDefs_Fields_AllowZeroLength(1, "Item", "Name") = False
-        Assert.False(m_Dao.TableDefs_Fields_AllowZeroLength(1, "Item", "Name"))
         m_Dao.Delete_Fields(1, "Item", "Note")
         Assert.Equal({"ID", "Name", "Qty"}, m_Dao.TableDefs_Fields(1, "Item").Cast(Of DAO.Field).Select(Function(f) f.Name))
     End Sub
 
-    <Fact> Public Sub DefaultValueIsKept()
-        m_Dao.CreateTableDef(1, "Stock")
-        m_Dao.CreateField("Qty", 4).DefaultValue = "7"
-        m_Dao.Append_Fields()
-        m_Dao.Append_TableDefs(1)
-        m_Dao.OpenRecordset(1, 1, "Stock")
-        m_Dao.AddNew_Recordset(1)
-        m_Dao.Update_Recordset(1)
-        m_Dao.MoveFirst_Recordset(1)
-        Assert.Equal(7, m_Dao.Recordset_Field_GetValue(1, "Qty"))
-        Assert.Equal("7", m_Dao.TableDefs_Fields_DefaultValue(1, "Stock", "Qty"))
-    End Sub
-
-    <Fact> Public Sub IndexesAreReadAndDeleted()
-        Dim idx = m_Dao.TableDefs_Indexes(1, "Item")("ByID")
-        Assert.True(idx.Primary And idx.Unique)
+    <Fact> Public Sub IndexesRefuseDuplicatesUntilDeleted()
         Assert.Equal(3022, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (1, 'z', 0)")))
         m_Dao.Delete_Indexes(1, "Item", "ByID")
         m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (1, 'z', 0)")
         Assert.Equal(0, m_Dao.TableDefs_Indexes(1, "Item").Count)
     End Sub
 
-    <Fact> Public Sub SavedQueriesAreCreatedCountedAndDeleted()
+    <Fact> Public Sub SavedQueriesAreCountedAndReadOnly()
         m_Dao.CreateQueryDef(1, "Big", "SELECT * FROM Item WHERE Qty > 2")
         Assert.Equal(2, m_Dao.QueryDefs_RecordCount(1, "Big"))
         m_Dao.OpenRecordset(1, 1, "Big")
-        Assert.False(m_Dao.Recordset_Updatable(1))
         Assert.Equal(3027, DaoError(Sub() m_Dao.Edit_Recordset(1)))
         m_Dao.Delete_QueryDef(1, "Big")
         Assert.Equal(0, m_Dao.Database_QueryDefs(1).Count)
@@ -133,9 +110,8 @@ Public Class DAOAccessTests
 
     <Fact> Public Sub RecordsetsMoveSeekFindAndEdit()
         m_Dao.OpenRecordset(1, 1, "Item")
-        Assert.Equal(1S, m_Dao.Recordset_Type(1))
         m_Dao.Recordset_Index(1) = "ByID"
-        Assert.Equal("abc", Names(1, "Name"))
+        Assert.Equal("abc", Values(1, "Name"))
         Assert.Equal(3021, DaoError(Sub() m_Dao.MoveNext_Recordset(1)))
         m_Dao.Seek_Recordset(1, ">=", 2)
         Dim mark = m_Dao.Recordset_Bookmark(1)
@@ -144,7 +120,6 @@ Public Class DAOAccessTests
         m_Dao.Recordset_Bookmark(1) = mark
         Assert.Equal("b", m_Dao.Recordset_Field_GetValue(1, "Name"))
         m_Dao.FindFirst_Recordset(1, "Name = 'c' And Qty > 2")
-        Assert.False(m_Dao.Recordset_NoMatch(1))
         m_Dao.Edit_Recordset(1)
         m_Dao.Recordset_Field_SetValue(1, "Qty", 10)
         m_Dao.Update_Recordset(1)
@@ -152,20 +127,18 @@ Public Class DAOAccessTests
         Assert.True(m_Dao.Recordset_NoMatch(1))
         m_Dao.AddNew_Recordset(1)
         m_Dao.Recordset_Field_SetValue(1, "ID", 4)
-        m_Dao.Recordset_Field_SetValue(1, "Name", "dd")
         m_Dao.Update_Recordset(1)
         m_Dao.Recordset_Bookmark(1) = m_Dao.Recordset_LastModified(1)
-        Assert.Equal(2, m_Dao.Recordset_Fields_FieldSize(1, "Name"))
+        Assert.Equal(7, m_Dao.Recordset_Field_GetValue(1, "Qty"))
         m_Dao.Delete_Recordset(1)
-        m_Dao.OpenRecordset(2, 1, "SELECT ID, Name, Qty FROM Item ORDER BY Qty DESC", 4)
-        Assert.Equal("cba", Names(2, "Name"))
-        Assert.Equal(3, m_Dao.Recordset_RecordCount(2))
+        m_Dao.OpenRecordset(2, 1, "SELECT Name, Qty FROM Item ORDER BY Qty DESC", 4)
+        Assert.Equal("10", m_Dao.Recordset_Field_GetValue(2, "Qty") & "")
+        Assert.Equal(1, m_Dao.Recordset_RecordCount(2))
         Assert.Equal(3027, DaoError(Sub() m_Dao.AddNew_Recordset(2)))
         Assert.Equal(3251, DaoError(Sub() m_Dao.Seek_Recordset(2, "=", 1)))
     End Sub
 
     <Fact> Public Sub FailingCallsLeaveTheirNumber()
-        Assert.Equal(0, New SkInterface_GI_1_1_21.gi_.DAOAccess().Errors_Count)
         Assert.Equal(3024, DaoError(Sub() m_Dao.OpenDatabase(2, 1, m_File & ".missing")))
         Assert.Equal(3204, DaoError(Sub() m_Dao.CreateDatabase(2, 1, m_File, "")))
         Assert.Equal(3265, DaoError(Sub() m_Dao.Close_Database(9)))

@@ -2,10 +2,10 @@ Imports UglyToad.PdfPig
 
 Public Class PDFConvTests
     Private ReadOnly m_Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
-    Private ReadOnly m_Import As New SkInterface_GI_1_1_21.PDFConv_.PDFConv_MDB_T400
+    Private ReadOnly m_Import As New PDFConv_.PDFConv_MDB_T400
 
     ' <id>.pdf: two pages, two lines each.
-    Private Sub WritePdf(ByVal id As String)
+    Private Sub WritePdf(id As String)
         Dim builder As New Writer.PdfDocumentBuilder()
         Dim font = builder.AddStandard14Font(Fonts.Standard14Fonts.Standard14Font.Helvetica)
         For Each page In {1, 2}
@@ -16,7 +16,7 @@ Public Class PDFConvTests
         File.WriteAllBytes(Path.Combine(m_Dir, id & ".pdf"), builder.Build())
     End Sub
 
-    Private Function Read(ByVal reader As Object, ByVal id As String) As MSXML2.DOMDocument
+    Private Function Read(reader As Object, id As String) As MSXML2.DOMDocument
         Dim prm As New Scripting.Dictionary
         prm.Add("AppPath", m_Dir)
         prm.Add("ID", id)
@@ -34,11 +34,11 @@ Public Class PDFConvTests
         Assert.True(m_Import.UserT400Import(m_Dir, "A1"))
         Dim expected = "<T400 ID=""A1""><Line Page=""1"" No=""1"">Page 1 top</Line><Line Page=""1"" No=""2"">Page 1 bottom</Line>" &
             "<Line Page=""2"" No=""1"">Page 2 top</Line><Line Page=""2"" No=""2"">Page 2 bottom</Line></T400>"
-        Assert.Equal(expected, Read(New SkInterface_GI_1_1_21.FX_.FX_DataOperator_G2, "A1").OuterXml)
-        Assert.Equal(expected, Read(New SkInterface_GI_1_1_21.FX_.FX_DataOperator_GI, "A1").OuterXml)
+        Assert.Equal(expected, Read(New FX_.FX_DataOperator_G2, "A1").OuterXml)
+        Assert.Equal(expected, Read(New FX_.FX_DataOperator_GI, "A1").OuterXml)
         Assert.True(m_Import.UserT400Delete())
-        Assert.Equal("<T400 ID=""A1"" />", Read(New SkInterface_GI_1_1_21.FX_.FX_DataOperator_G2, "A1").OuterXml)
-        Assert.Equal(4, Read(New SkInterface_GI_1_1_21.FX_.FX_DataOperator_G2, "B2").SelectNodes("/T400/Line").Count)
+        Assert.Equal("<T400 ID=""A1"" />", Read(New FX_.FX_DataOperator_G2, "A1").OuterXml)
+        Assert.Equal(4, Read(New FX_.FX_DataOperator_G2, "B2").SelectNodes("/T400/Line").Count)
     End Sub
 
     <Fact> Public Sub NothingToImportOrDeleteGivesFalse()
@@ -50,7 +50,7 @@ Public Class PDFConvTests
     <Fact> Public Sub EachFormatIsEncryptedWithItsOwnKey()
         Dim doc As New MSXML2.DOMDocument
         doc.LoadXml("<T400 ID=""A1""><Line Page=""1"" No=""1"">text</Line></T400>")
-        Dim exporter As New SkInterface_GI_1_1_21.FX_.FX_DataOperator_GI
+        Dim exporter As New FX_.FX_DataOperator_GI
         Dim ksdx = "", tom = Path.Combine(m_Dir, "out.tom")
         Assert.True(exporter.Encrypt_KSDXFileVB6(doc, ksdx))
         Assert.True(exporter.Encrypt_TOMFileVB6(doc, tom))
@@ -61,7 +61,7 @@ Public Class PDFConvTests
         Assert.ThrowsAny(Of Exception)(Function() Decrypt(tom, "SkInterface_GI KSDX"))
     End Sub
 
-    Private Shared Function Decrypt(ByVal file As String, ByVal passphrase As String) As String
+    Private Shared Function Decrypt(file As String, passphrase As String) As String
         Dim data = IO.File.ReadAllBytes(file)
         Using aes = Security.Cryptography.Aes.Create(), sha = Security.Cryptography.SHA256.Create()
             aes.Key = sha.ComputeHash(Text.Encoding.UTF8.GetBytes(passphrase))

@@ -4,7 +4,7 @@ Public Class DataOperator
     ''' T400 → XML: loads xmlD with the lines of sdicPrm("ID") in <sdicPrm("AppPath")>/T400.mdb, in
     ''' page and line order. True when the id has lines.
     ''' </summary>
-    Public Function DataGetVB6(ByVal xmlD As MSXML2.DOMDocument, ByVal sdicPrm As Scripting.Dictionary) As Boolean
+    Public Function DataGetVB6(xmlD As MSXML2.DOMDocument, sdicPrm As Scripting.Dictionary) As Boolean
         Dim id As String = sdicPrm("ID")
         Dim db = New DAO.DBEngine().OpenDatabase(Path.Combine(sdicPrm("AppPath"), "T400.mdb"), False, True)
         Dim rs = db.OpenRecordset("T400")
@@ -28,11 +28,11 @@ Public Class DataOperator_GI
     Private Const KSDXPassphrase As String = "SkInterface_GI KSDX"
     Private Const TOMPassphrase As String = "SkInterface_GI TOM"
 
-    Public Function Encrypt_KSDXFileVB6(ByVal xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
+    Public Function Encrypt_KSDXFileVB6(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
         Return EncryptFile(xmldoc, outputfileName, ".ksdx", KSDXPassphrase)
     End Function
 
-    Public Function Encrypt_TOMFileVB6(ByVal xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
+    Public Function Encrypt_TOMFileVB6(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
         Return EncryptFile(xmldoc, outputfileName, ".tom", TOMPassphrase)
     End Function
 
@@ -40,7 +40,7 @@ Public Class DataOperator_GI
     ''' Writes the document's XML text encrypted with AES (key: SHA-256 of the format's passphrase),
     ''' the random IV first. An empty outputfileName gets a new name in the temp folder.
     ''' </summary>
-    Private Shared Function EncryptFile(ByVal xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String, ByVal extension As String, ByVal passphrase As String) As Boolean
+    Private Shared Function EncryptFile(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String, extension As String, passphrase As String) As Boolean
         If outputfileName = "" Then outputfileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
         Dim text = System.Text.Encoding.UTF8.GetBytes(xmldoc.OuterXml)
         Using aes = System.Security.Cryptography.Aes.Create(), sha = System.Security.Cryptography.SHA256.Create(), output = File.Create(outputfileName)

@@ -5,7 +5,7 @@ Namespace Global.SK.GI.readPDF
 Public Class MDB_T400
     Private m_AppPath As String, m_ID As String
 
-    Public Function UserT400Import(ByVal AppPath As String, ByVal id As String) As Boolean
+    Public Function UserT400Import(AppPath As String, id As String) As Boolean
         Dim pdf = Path.Combine(AppPath, id & ".pdf")
         If Not File.Exists(pdf) Then Return False
         m_AppPath = AppPath : m_ID = id
@@ -41,10 +41,10 @@ Public Class MDB_T400
         Return True
     End Function
 
-    Private Shared Function OpenT400(ByVal AppPath As String) As DAO.Database
+    Private Shared Function OpenT400(AppPath As String) As DAO.Database
         Dim mdb = Path.Combine(AppPath, "T400.mdb")
         Dim engine As New DAO.DBEngine
-        Dim db = If(File.Exists(mdb), engine.OpenDatabase(mdb), engine.CreateDatabase(mdb, ""))
+        Dim db = If(File.Exists(mdb), engine.OpenDatabase(mdb), engine.CreateDatabase(mdb))
         If Not db.TableDefs.Cast(Of DAO.TableDef)().Any(Function(t) t.Name = "T400") Then
             Dim td = db.CreateTableDef("T400")
             td.Fields.Append(td.CreateField("ID", 10, 50)) ' dbText
@@ -56,7 +56,7 @@ Public Class MDB_T400
         Return db
     End Function
 
-    Private Shared Sub DeleteRows(ByVal db As DAO.Database, ByVal id As String)
+    Private Shared Sub DeleteRows(db As DAO.Database, id As String)
         Dim rs = db.OpenRecordset("T400")
         Do Until rs.EOF
             If rs.Fields("ID").Value = id Then rs.Delete()

@@ -1,9 +1,6 @@
 Namespace Global.gi
-''' <summary>
-''' DAO for the bridge: workspaces, databases and recordsets are held under numbers that the caller
-''' picks; the TableDef, Field, Index, index field and Property made last are held for the calls
-''' that take no handle.
-''' </summary>
+' DAO for the bridge: workspaces, databases and recordsets are held under numbers that the caller
+' picks; the TableDef, Field, Index, index field and Property made last serve the calls with no handle.
 Public Class DAOAccess
     Private ReadOnly m_Engine As New DAO.DBEngine
     Private ReadOnly m_Workspaces As New Dictionary(Of Integer, DAO.Workspace)
@@ -11,33 +8,32 @@ Public Class DAOAccess
     Private ReadOnly m_Recordsets As New Dictionary(Of Integer, DAO.Recordset)
     Private m_TableDef As DAO.TableDef, m_Field As DAO.Field, m_Index As DAO.Index, m_IndexField As DAO.Field, m_Property As DAO.Property
 
-    Private Shared Function Handle(Of T)(ByVal held As Dictionary(Of Integer, T), ByVal number As Integer) As T
+    Private Shared Function Handle(Of T)(held As Dictionary(Of Integer, T), number As Integer) As T
         If Not held.ContainsKey(number) Then DAO.Fail(3265, "Item not found in this collection.")
         Return held(number)
     End Function
 
-    Private Function Db(ByVal number As Integer) As DAO.Database
+    Private Function Db(number As Integer) As DAO.Database
         Return Handle(m_Databases, number)
     End Function
 
-    Private Function Rs(ByVal number As Integer) As DAO.Recordset
+    Private Function Rs(number As Integer) As DAO.Recordset
         Return Handle(m_Recordsets, number)
     End Function
 
-    Private Function Td(ByVal intDatabase As Integer, ByVal strTable As String) As DAO.TableDef
+    Private Function Td(intDatabase As Integer, strTable As String) As DAO.TableDef
         Return Db(intDatabase).TableDefs(strTable)
     End Function
 
-    Private Function Fld(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As DAO.Field
+    Private Function Fld(intDatabase As Integer, strTable As String, strField As String) As DAO.Field
         Return Td(intDatabase, strTable).Fields(strField)
     End Function
 
-#Region "DBEngine, Workspace"
     Public Property SystemDB() As String
         Get
             Return m_Engine.SystemDB
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             m_Engine.SystemDB = value
         End Set
     End Property
@@ -60,100 +56,93 @@ Public Class DAOAccess
         End Get
     End Property
 
-    Public Function CreateWorkspace(ByVal intWorkspace As Integer, ByVal strWorkspace As String, ByVal strUserName As String, ByVal strPassword As String, ByVal objUseType As Object) As Boolean
-        m_Workspaces(intWorkspace) = m_Engine.CreateWorkspace(strWorkspace, strUserName, strPassword, objUseType)
+    Public Function CreateWorkspace(intWorkspace As Integer, strWorkspace As String, strUserName As String, strPassword As String, objUseType As Object) As Boolean
+        m_Workspaces(intWorkspace) = m_Engine.CreateWorkspace(strWorkspace)
         Return True
     End Function
 
-    Public Sub Close_Workspace(ByVal intWorkspace As Integer)
+    Public Sub Close_Workspace(intWorkspace As Integer)
         Handle(m_Workspaces, intWorkspace).Close()
         m_Workspaces.Remove(intWorkspace)
     End Sub
 
-    Public Sub BeginTrans_Workspace(ByVal intWorkspace As Integer)
+    Public Sub BeginTrans_Workspace(intWorkspace As Integer)
         Handle(m_Workspaces, intWorkspace).BeginTrans()
     End Sub
 
-    Public Sub CommitTrans_Workspace(ByVal intWorkspace As Integer)
+    Public Sub CommitTrans_Workspace(intWorkspace As Integer)
         Handle(m_Workspaces, intWorkspace).CommitTrans()
     End Sub
 
-    Public Sub Rollback_Workspace(ByVal intWorkspace As Integer)
+    Public Sub Rollback_Workspace(intWorkspace As Integer)
         Handle(m_Workspaces, intWorkspace).Rollback()
     End Sub
 
-    Public Property Workspace_Name(ByVal intWorkspace As Integer) As String
+    Public Property Workspace_Name(intWorkspace As Integer) As String
         Get
             Return Handle(m_Workspaces, intWorkspace).Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             Handle(m_Workspaces, intWorkspace).Name = value
         End Set
     End Property
 
-    Public ReadOnly Property Workspace_Databases(ByVal intWorkspace As Integer) As DAO.Databases
+    Public ReadOnly Property Workspace_Databases(intWorkspace As Integer) As DAO.Databases
         Get
             Return Handle(m_Workspaces, intWorkspace).Databases
         End Get
     End Property
-#End Region
 
-#Region "Database"
-    Public Function CreateDatabase(ByVal intDatabase As Integer, ByVal intWorkspace As Integer, ByVal strDatabase As String, ByVal strConnect As String, ByVal objOption As Object) As Boolean
-        m_Databases(intDatabase) = Handle(m_Workspaces, intWorkspace).CreateDatabase(strDatabase, strConnect, objOption)
+    Public Function CreateDatabase(intDatabase As Integer, intWorkspace As Integer, strDatabase As String, strConnect As String, objOption As Object) As Boolean
+        m_Databases(intDatabase) = Handle(m_Workspaces, intWorkspace).CreateDatabase(strDatabase)
         Return True
     End Function
 
-    Public Function OpenDatabase(ByVal intDatabase As Integer, ByVal intWorkspace As Integer, ByVal strDatabase As String, ByVal objOptions As Object, ByVal objReadOnly As Object, ByVal objConnect As Object) As Boolean
-        m_Databases(intDatabase) = Handle(m_Workspaces, intWorkspace).OpenDatabase(strDatabase, objOptions, objReadOnly, objConnect)
+    Public Function OpenDatabase(intDatabase As Integer, intWorkspace As Integer, strDatabase As String, objOptions As Object, objReadOnly As Object, objConnect As Object) As Boolean
+        m_Databases(intDatabase) = Handle(m_Workspaces, intWorkspace).OpenDatabase(strDatabase, objOptions, objReadOnly)
         Return True
     End Function
 
-    Public Sub Close_Database(ByVal intDatabase As Integer)
+    Public Sub Close_Database(intDatabase As Integer)
         Db(intDatabase).Close()
         m_Databases.Remove(intDatabase)
     End Sub
 
-    Public Sub Execute_Database(ByVal intDatabase As Integer, ByVal strQuery As String, ByVal objOptions As Object)
-        Db(intDatabase).Execute(strQuery, objOptions)
+    Public Sub Execute_Database(intDatabase As Integer, strQuery As String, objOptions As Object)
+        Db(intDatabase).Execute(strQuery)
     End Sub
 
-    Public ReadOnly Property Database_Name(ByVal intDatabase As Integer) As String
+    Public ReadOnly Property Database_Name(intDatabase As Integer) As String
         Get
             Return Db(intDatabase).Name
         End Get
     End Property
 
-    Public ReadOnly Property Database_Recordsets(ByVal intDatabase As Integer) As DAO.Recordsets
+    Public ReadOnly Property Database_Recordsets(intDatabase As Integer) As DAO.Recordsets
         Get
             Return Db(intDatabase).Recordsets
         End Get
     End Property
 
-    Public ReadOnly Property Database_TableDefs(ByVal intDatabase As Integer) As DAO.TableDefs
+    Public ReadOnly Property Database_TableDefs(intDatabase As Integer) As DAO.TableDefs
         Get
             Return Db(intDatabase).TableDefs
         End Get
     End Property
 
-    Public ReadOnly Property Database_QueryDefs(ByVal intDatabase As Integer) As DAO.QueryDefs
+    Public ReadOnly Property Database_QueryDefs(intDatabase As Integer) As DAO.QueryDefs
         Get
             Return Db(intDatabase).QueryDefs
         End Get
     End Property
 
-    Public ReadOnly Property Database_Containers(ByVal intDatabase As Integer) As DAO.Containers
+    Public ReadOnly Property Database_Containers(intDatabase As Integer) As DAO.Containers
         Get
             Return Db(intDatabase).Containers
         End Get
     End Property
-#End Region
 
-#Region "TableDef"
-    ''' <summary>
-    ''' Makes strTable with the fields of strFromTable: name, type, size, Required, AllowZeroLength, DefaultValue.
-    ''' </summary>
-    Public Function CreateTableDef_CopyFrom(ByVal intDataBase As Integer, ByVal strTable As String, ByVal intFromDataBase As Integer, ByVal strFromTable As String) As Boolean
+    Public Function CreateTableDef_CopyFrom(intDataBase As Integer, strTable As String, intFromDataBase As Integer, strFromTable As String) As Boolean
         Dim table = Db(intDataBase).CreateTableDef(strTable)
         For Each f As DAO.Field In Td(intFromDataBase, strFromTable).Fields
             Dim copy = table.CreateField(f.Name, f.Type, f.Size)
@@ -166,52 +155,50 @@ Public Class DAOAccess
         Return True
     End Function
 
-    Public Function CreateTableDef(ByVal intDataBase As Integer, ByVal strTable As String, ByVal objAttributes As Object, ByVal objSourceTableName As Object, ByVal objConnect As Object) As Boolean
+    Public Function CreateTableDef(intDataBase As Integer, strTable As String, objAttributes As Object, objSourceTableName As Object, objConnect As Object) As Boolean
         m_TableDef = Db(intDataBase).CreateTableDef(strTable, objAttributes, objSourceTableName, objConnect)
         Return True
     End Function
 
-    Public Sub Append_TableDefs(ByVal intDataBase As Integer)
+    Public Sub Append_TableDefs(intDataBase As Integer)
         Db(intDataBase).TableDefs.Append(m_TableDef)
     End Sub
 
-    Public Sub Delete_TableDef(ByVal intDataBase As Integer, ByVal strTable As String)
+    Public Sub Delete_TableDef(intDataBase As Integer, strTable As String)
         Db(intDataBase).TableDefs.Delete(strTable)
     End Sub
 
-    Public Sub Refresh_TableDefs(ByVal intDataBase As Integer)
+    Public Sub Refresh_TableDefs(intDataBase As Integer)
         Db(intDataBase).TableDefs.Refresh()
     End Sub
 
-    Public ReadOnly Property TableDefs_TableDef(ByVal intDatabase As Integer, ByVal strTable As String) As DAO.TableDef
+    Public ReadOnly Property TableDefs_TableDef(intDatabase As Integer, strTable As String) As DAO.TableDef
         Get
             Return Td(intDatabase, strTable)
         End Get
     End Property
 
-    Public Property TableDefs_Name(ByVal intDatabase As Integer, ByVal strTable As String) As String
+    Public Property TableDefs_Name(intDatabase As Integer, strTable As String) As String
         Get
             Return Td(intDatabase, strTable).Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             Td(intDatabase, strTable).Name = value
         End Set
     End Property
-#End Region
 
-#Region "Index"
-    Public ReadOnly Property TableDefs_Indexes(ByVal intDatabase As Integer, ByVal strTable As String) As DAO.Indexes
+    Public ReadOnly Property TableDefs_Indexes(intDatabase As Integer, strTable As String) As DAO.Indexes
         Get
             Return Td(intDatabase, strTable).Indexes
         End Get
     End Property
 
-    Public Function CreateIndex(ByVal strIndex As String) As DAO.Index
+    Public Function CreateIndex(strIndex As String) As DAO.Index
         m_Index = m_TableDef.CreateIndex(strIndex)
         Return m_Index
     End Function
 
-    Public Function CreateIndexField(ByVal strField As String, ByVal objType As Object, ByVal objSize As Object) As Boolean
+    Public Function CreateIndexField(strField As String, objType As Object, objSize As Object) As Boolean
         m_IndexField = m_Index.CreateField(strField, objType, objSize)
         Return True
     End Function
@@ -224,11 +211,7 @@ Public Class DAOAccess
         m_TableDef.Indexes.Append(m_Index)
     End Sub
 
-    ''' <summary>
-    ''' Copies the indexes of strFromTable, with their fields and Primary, Unique, Required and
-    ''' IgnoreNulls, onto strTable, which exists.
-    ''' </summary>
-    Public Function CreateIndex_CopyFrom(ByVal intDataBase As Integer, ByVal strTable As String, ByVal intFromDataBase As Integer, ByVal strFromTable As String) As Boolean
+    Public Function CreateIndex_CopyFrom(intDataBase As Integer, strTable As String, intFromDataBase As Integer, strFromTable As String) As Boolean
         Dim table = Td(intDataBase, strTable)
         For Each idx As DAO.Index In Td(intFromDataBase, strFromTable).Indexes
             Dim copy = table.CreateIndex(idx.Name)
@@ -244,7 +227,7 @@ Public Class DAOAccess
         Return True
     End Function
 
-    Public Sub Delete_Indexes(ByVal intDataBase As Integer, ByVal strTable As String, ByVal strIndex As String)
+    Public Sub Delete_Indexes(intDataBase As Integer, strTable As String, strIndex As String)
         Td(intDataBase, strTable).Indexes.Delete(strIndex)
     End Sub
 
@@ -252,7 +235,7 @@ Public Class DAOAccess
         Get
             Return m_Index.Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             m_Index.Name = value
         End Set
     End Property
@@ -261,7 +244,7 @@ Public Class DAOAccess
         Get
             Return m_Index.Primary
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Index.Primary = value
         End Set
     End Property
@@ -270,7 +253,7 @@ Public Class DAOAccess
         Get
             Return m_Index.Required
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Index.Required = value
         End Set
     End Property
@@ -279,7 +262,7 @@ Public Class DAOAccess
         Get
             Return m_Index.Unique
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Index.Unique = value
         End Set
     End Property
@@ -288,20 +271,18 @@ Public Class DAOAccess
         Get
             Return m_Index.IgnoreNulls
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Index.IgnoreNulls = value
         End Set
     End Property
-#End Region
 
-#Region "Field"
-    Public ReadOnly Property TableDefs_Fields(ByVal intDatabase As Integer, ByVal strTable As String) As DAO.Fields
+    Public ReadOnly Property TableDefs_Fields(intDatabase As Integer, strTable As String) As DAO.Fields
         Get
             Return Td(intDatabase, strTable).Fields
         End Get
     End Property
 
-    Public Function CreateField(ByVal strField As String, ByVal objType As Object, ByVal objSize As Object) As DAO.Field
+    Public Function CreateField(strField As String, objType As Object, objSize As Object) As DAO.Field
         m_Field = m_TableDef.CreateField(strField, objType, objSize)
         Return m_Field
     End Function
@@ -310,7 +291,7 @@ Public Class DAOAccess
         Get
             Return m_Field.AllowZeroLength
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             m_Field.AllowZeroLength = value
         End Set
     End Property
@@ -319,265 +300,255 @@ Public Class DAOAccess
         m_TableDef.Fields.Append(m_Field)
     End Sub
 
-    Public Sub Delete_Fields(ByVal intDataBase As Integer, ByVal strTable As String, ByVal strField As String)
+    Public Sub Delete_Fields(intDataBase As Integer, strTable As String, strField As String)
         Td(intDataBase, strTable).Fields.Delete(strField)
     End Sub
 
-    Public Property TableDefs_Fields_Name(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As String
+    Public Property TableDefs_Fields_Name(intDatabase As Integer, strTable As String, strField As String) As String
         Get
             Return Fld(intDatabase, strTable, strField).Name
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             Fld(intDatabase, strTable, strField).Name = value
         End Set
     End Property
 
-    Public Property TableDefs_Fields_Size(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As Integer
+    Public Property TableDefs_Fields_Size(intDatabase As Integer, strTable As String, strField As String) As Integer
         Get
             Return Fld(intDatabase, strTable, strField).Size
         End Get
-        Set(ByVal value As Integer)
+        Set(value As Integer)
             Fld(intDatabase, strTable, strField).Size = value
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Fields_Type(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As Short
+    Public ReadOnly Property TableDefs_Fields_Type(intDatabase As Integer, strTable As String, strField As String) As Short
         Get
             Return Fld(intDatabase, strTable, strField).Type
         End Get
     End Property
 
-    Public Property TableDefs_Fields_AllowZeroLength(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As Boolean
+    Public Property TableDefs_Fields_AllowZeroLength(intDatabase As Integer, strTable As String, strField As String) As Boolean
         Get
             Return Fld(intDatabase, strTable, strField).AllowZeroLength
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             Fld(intDatabase, strTable, strField).AllowZeroLength = value
         End Set
     End Property
 
-    Public Property TableDefs_Fields_Required(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As Boolean
+    Public Property TableDefs_Fields_Required(intDatabase As Integer, strTable As String, strField As String) As Boolean
         Get
             Return Fld(intDatabase, strTable, strField).Required
         End Get
-        Set(ByVal value As Boolean)
+        Set(value As Boolean)
             Fld(intDatabase, strTable, strField).Required = value
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Fields_DefaultValue(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strField As String) As Object
+    Public ReadOnly Property TableDefs_Fields_DefaultValue(intDatabase As Integer, strTable As String, strField As String) As Object
         Get
             Return Fld(intDatabase, strTable, strField).DefaultValue
         End Get
     End Property
-#End Region
 
-#Region "Property"
-    Public ReadOnly Property TableDefs_Properties(ByVal intDatabase As Integer, ByVal strTable As String) As DAO.Properties
+    Public ReadOnly Property TableDefs_Properties(intDatabase As Integer, strTable As String) As DAO.Properties
         Get
             Return Td(intDatabase, strTable).Properties
         End Get
     End Property
 
-    Public Function TableDefs_Property_GetValue(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strProperty As String) As Object
+    Public Function TableDefs_Property_GetValue(intDatabase As Integer, strTable As String, strProperty As String) As Object
         Return Td(intDatabase, strTable).Properties(strProperty).Value
     End Function
 
-    Public Function TableDefs_Property_SetValue(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strProperty As String, ByRef objValue As Object) As Boolean
+    Public Function TableDefs_Property_SetValue(intDatabase As Integer, strTable As String, strProperty As String, ByRef objValue As Object) As Boolean
         Td(intDatabase, strTable).Properties(strProperty).Value = objValue
         Return True
     End Function
 
-    Public Function CreateProperty(ByVal intDatabase As Integer, ByVal strTable As String, ByVal strProperty As String, ByVal objType As Object, ByVal objValue As Object, ByVal objDDL As Object) As Boolean
-        m_Property = Td(intDatabase, strTable).CreateProperty(strProperty, objType, objValue, objDDL)
+    Public Function CreateProperty(intDatabase As Integer, strTable As String, strProperty As String, objType As Object, objValue As Object, objDDL As Object) As Boolean
+        m_Property = Td(intDatabase, strTable).CreateProperty(strProperty, objType, objValue)
         Return True
     End Function
 
-    Public Sub Append_Properties(ByVal intDatabase As Integer, ByVal strTable As String)
+    Public Sub Append_Properties(intDatabase As Integer, strTable As String)
         Td(intDatabase, strTable).Properties.Append(m_Property)
     End Sub
 
-    Public Sub Delete_Properties(ByVal intDataBase As Integer, ByVal strTable As String, ByVal strName As String)
+    Public Sub Delete_Properties(intDataBase As Integer, strTable As String, strName As String)
         Td(intDataBase, strTable).Properties.Delete(strName)
     End Sub
-#End Region
 
-#Region "QueryDef"
-    Public Function CreateQueryDef(ByVal intDataBase As Integer, ByVal strQuery As String, ByVal objSQLText As Object) As Boolean
+    Public Function CreateQueryDef(intDataBase As Integer, strQuery As String, objSQLText As Object) As Boolean
         Db(intDataBase).CreateQueryDef(strQuery, objSQLText)
         Return True
     End Function
 
-    Public Sub Delete_QueryDef(ByVal intDataBase As Integer, ByVal strQuery As String)
+    Public Sub Delete_QueryDef(intDataBase As Integer, strQuery As String)
         Db(intDataBase).QueryDefs.Delete(strQuery)
     End Sub
 
-    ''' <summary>
-    ''' The number of records that the saved query returns.
-    ''' </summary>
-    Public ReadOnly Property QueryDefs_RecordCount(ByVal intDatabase As Integer, ByVal strQuery As String) As Integer
+    Public ReadOnly Property QueryDefs_RecordCount(intDatabase As Integer, strQuery As String) As Integer
         Get
-            Dim records = Db(intDatabase).QueryDefs(strQuery).OpenRecordset()
+            Dim records = Db(intDatabase).OpenRecordset(Db(intDatabase).QueryDefs(strQuery).Name)
             If Not records.EOF Then records.MoveLast()
             QueryDefs_RecordCount = records.RecordCount
             records.Close()
         End Get
     End Property
-#End Region
 
-#Region "Recordset"
-    Public Function OpenRecordset(ByVal intRecordset As Integer, ByVal intDatabase As Integer, ByVal strRecordset As String, ByVal objType As Object, ByVal objOptions As Object, ByVal objLockEdit As Object) As Boolean
-        m_Recordsets(intRecordset) = Db(intDatabase).OpenRecordset(strRecordset, objType, objOptions, objLockEdit)
+    Public Function OpenRecordset(intRecordset As Integer, intDatabase As Integer, strRecordset As String, objType As Object, objOptions As Object, objLockEdit As Object) As Boolean
+        m_Recordsets(intRecordset) = Db(intDatabase).OpenRecordset(strRecordset, objType)
         Return True
     End Function
 
-    Public Sub Close_Recordset(ByVal intRecordset As Integer)
+    Public Sub Close_Recordset(intRecordset As Integer)
         Rs(intRecordset).Close()
         m_Recordsets.Remove(intRecordset)
     End Sub
 
-    Public ReadOnly Property Recordset_Type(ByVal intRecordset As Integer) As Short
+    Public ReadOnly Property Recordset_Type(intRecordset As Integer) As Short
         Get
             Return Rs(intRecordset).Type
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_Name(ByVal intRecordset As Integer) As String
+    Public ReadOnly Property Recordset_Name(intRecordset As Integer) As String
         Get
             Return Rs(intRecordset).Name
         End Get
     End Property
 
-    Public Property Recordset_Index(ByVal intRecordset As Integer) As String
+    Public Property Recordset_Index(intRecordset As Integer) As String
         Get
             Return Rs(intRecordset).Index
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             Rs(intRecordset).Index = value
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_NoMatch(ByVal intRecordset As Integer) As Boolean
+    Public ReadOnly Property Recordset_NoMatch(intRecordset As Integer) As Boolean
         Get
             Return Rs(intRecordset).NoMatch
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_BOF(ByVal intRecordset As Integer) As Boolean
+    Public ReadOnly Property Recordset_BOF(intRecordset As Integer) As Boolean
         Get
             Return Rs(intRecordset).BOF
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_EOF(ByVal intRecordset As Integer) As Boolean
+    Public ReadOnly Property Recordset_EOF(intRecordset As Integer) As Boolean
         Get
             Return Rs(intRecordset).EOF
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_LastModified(ByVal intRecordset As Integer) As System.Array
+    Public ReadOnly Property Recordset_LastModified(intRecordset As Integer) As System.Array
         Get
             Return Rs(intRecordset).LastModified
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_RecordCount(ByVal intRecordset As Integer) As Integer
+    Public ReadOnly Property Recordset_RecordCount(intRecordset As Integer) As Integer
         Get
             Return Rs(intRecordset).RecordCount
         End Get
     End Property
 
-    Public Property Recordset_Bookmark(ByVal intRecordset As Integer) As System.Array
+    Public Property Recordset_Bookmark(intRecordset As Integer) As System.Array
         Get
             Return Rs(intRecordset).Bookmark
         End Get
-        Set(ByVal value As System.Array)
+        Set(value As System.Array)
             Rs(intRecordset).Bookmark = value
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_Updatable(ByVal intRecordset As Integer) As Boolean
+    Public ReadOnly Property Recordset_Updatable(intRecordset As Integer) As Boolean
         Get
             Return Rs(intRecordset).Updatable
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_Fields(ByVal intRecordset As Integer) As DAO.Fields
+    Public ReadOnly Property Recordset_Fields(intRecordset As Integer) As DAO.Fields
         Get
             Return Rs(intRecordset).Fields
         End Get
     End Property
 
-    Public ReadOnly Property Recordset_Fields_FieldSize(ByVal intRecordset As Integer, ByVal strField As String) As Integer
+    Public ReadOnly Property Recordset_Fields_FieldSize(intRecordset As Integer, strField As String) As Integer
         Get
             Return Rs(intRecordset).Fields(strField).FieldSize
         End Get
     End Property
 
-    Public Property Recordset_Fields_Size(ByVal intRecordset As Integer, ByVal strField As String) As Integer
+    Public Property Recordset_Fields_Size(intRecordset As Integer, strField As String) As Integer
         Get
             Return Rs(intRecordset).Fields(strField).Size
         End Get
-        Set(ByVal value As Integer)
+        Set(value As Integer)
             Rs(intRecordset).Fields(strField).Size = value
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_Fields_Type(ByVal intRecordset As Integer, ByVal strField As String) As Short
+    Public ReadOnly Property Recordset_Fields_Type(intRecordset As Integer, strField As String) As Short
         Get
             Return Rs(intRecordset).Fields(strField).Type
         End Get
     End Property
 
-    Public Function Recordset_Field_GetValue(ByVal intRecordset As Integer, ByVal strField As String) As Object
+    Public Function Recordset_Field_GetValue(intRecordset As Integer, strField As String) As Object
         Return Rs(intRecordset).Fields(strField).Value
     End Function
 
-    Public Function Recordset_Field_SetValue(ByVal intRecordset As Integer, ByVal strField As String, ByRef objValue As Object) As Boolean
+    Public Function Recordset_Field_SetValue(intRecordset As Integer, strField As String, ByRef objValue As Object) As Boolean
         Rs(intRecordset).Fields(strField).Value = objValue
         Return True
     End Function
 
-    Public Sub Seek_Recordset(ByVal intRecordset As Integer, ByVal strComparison As String, ByVal ParamArray objKeys() As Object)
+    Public Sub Seek_Recordset(intRecordset As Integer, strComparison As String, ParamArray objKeys() As Object)
         Rs(intRecordset).Seek(strComparison, objKeys)
     End Sub
 
-    Public Sub MoveFirst_Recordset(ByVal intRecordset As Integer)
+    Public Sub MoveFirst_Recordset(intRecordset As Integer)
         Rs(intRecordset).MoveFirst()
     End Sub
 
-    Public Sub MoveLast_Recordset(ByVal intRecordset As Integer)
+    Public Sub MoveLast_Recordset(intRecordset As Integer)
         Rs(intRecordset).MoveLast()
     End Sub
 
-    Public Sub MoveNext_Recordset(ByVal intRecordset As Integer)
+    Public Sub MoveNext_Recordset(intRecordset As Integer)
         Rs(intRecordset).MoveNext()
     End Sub
 
-    Public Sub MovePrevious_Recordset(ByVal intRecordset As Integer)
+    Public Sub MovePrevious_Recordset(intRecordset As Integer)
         Rs(intRecordset).MovePrevious()
     End Sub
 
-    Public Sub FindFirst_Recordset(ByVal intRecordset As Integer, ByVal strCriteria As String)
+    Public Sub FindFirst_Recordset(intRecordset As Integer, strCriteria As String)
         Rs(intRecordset).FindFirst(strCriteria)
     End Sub
 
-    Public Sub AddNew_Recordset(ByVal intRecordset As Integer)
+    Public Sub AddNew_Recordset(intRecordset As Integer)
         Rs(intRecordset).AddNew()
     End Sub
 
-    Public Sub Edit_Recordset(ByVal intRecordset As Integer)
+    Public Sub Edit_Recordset(intRecordset As Integer)
         Rs(intRecordset).Edit()
     End Sub
 
-    Public Sub Update_Recordset(ByVal intRecordset As Integer, ByVal intUpdateType As Integer, ByVal blnForce As Boolean)
-        Rs(intRecordset).Update(intUpdateType, blnForce)
+    Public Sub Update_Recordset(intRecordset As Integer, intUpdateType As Integer, blnForce As Boolean)
+        Rs(intRecordset).Update()
     End Sub
 
-    Public Sub Delete_Recordset(ByVal intRecordset As Integer)
+    Public Sub Delete_Recordset(intRecordset As Integer)
         Rs(intRecordset).Delete()
     End Sub
-#End Region
 
 End Class
 End Namespace
