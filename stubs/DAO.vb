@@ -509,7 +509,6 @@ Public Class Recordset
     Private m_Position, m_Seen As Integer
     Private m_Deleted, m_Adding As Boolean
     Private m_Buffer() As Object
-    Private ReadOnly m_Changed As New List(Of Integer)
     Private m_Index As String
     Private m_LastModified As Object
     Public ReadOnly Property Name As String
@@ -555,7 +554,6 @@ Public Class Recordset
     Friend Sub SetValue(ordinal As Integer, value As Object)
         If m_Buffer Is Nothing Then Fail(3020, NoEdit)
         m_Buffer(ordinal) = value
-        If Not m_Changed.Contains(ordinal) Then m_Changed.Add(ordinal)
     End Sub
 
     Public ReadOnly Property BOF() As Boolean
@@ -676,23 +674,22 @@ Public Class Recordset
         If Not Updatable Then Fail(3027, "Cannot update. Database or object is read-only.")
         m_Buffer = buffer
         m_Adding = adding
-        m_Changed.Clear()
     End Sub
 
-    ' Writes the fields set since AddNew or Edit; the values go to SQLite as parameters.
+    ' Writes the fields that hold a value (after AddNew, those set); the values go as parameters.
     Public Sub Update()
         If m_Buffer Is Nothing Then Fail(3020, NoEdit)
-        Dim names = m_Changed.Select(Function(c) Q(Fields.List(c - 1).Name)).ToArray()
-        Dim args = m_Changed.Select(Function(c) m_Buffer(c)).ToList()
-        Dim params = names.Select(Function(n, i) "@p" & i).ToArray()
-        Dim id As Object
+        Dim cols = Enumerable.Range(1, Fields.Count).Where(Function(c) m_Buffer(c) IsNot Nothing).ToList()
+        Dim names = "(" & String.Join(", ", cols.Select(Function(c) Q(Fields.List(c - 1).Name))) & ")"
+        Dim params = "(" & String.Join(", ", cols.Select(Function(c, i) "@p" & i)) & ")"
+        Dim args = cols.Select(Function(c) m_Buffer(c)).ToList()
+        Dim id = If(m_Adding, Nothing, m_Rows(m_Position)(0))
         If m_Adding Then
-            m_Database.Run("INSERT INTO " & Q(m_Table) & If(names.Length = 0, " DEFAULT VALUES", " (" & String.Join(", ", names) & ") VALUES (" & String.Join(", ", params) & ")"), args.ToArray())
+            m_Database.Run("INSERT INTO " & Q(m_Table) & If(cols.Count = 0, " DEFAULT VALUES", names & " VALUES " & params), args.ToArray())
             id = m_Database.Query("SELECT last_insert_rowid()").Data(0)(0)
         Else
-            id = m_Rows(m_Position)(0)
             args.Add(id)
-            If names.Length > 0 Then m_Database.Run("UPDATE " & Q(m_Table) & " SET " & String.Join(", ", names.Select(Function(n, i) n & " = " & params(i))) & " WHERE rowid = @p" & names.Length, args.ToArray())
+            m_Database.Run("UPDATE " & Q(m_Table) & " SET " & names & " = " & params & " WHERE rowid = @p" & cols.Count, args.ToArray())
         End If
         Dim row = m_Database.Query("SELECT rowid, * FROM " & Q(m_Table) & " WHERE rowid = @p0", id).Data(0)
         If m_Adding Then m_Rows.Add(row) Else m_Rows(m_Position) = row

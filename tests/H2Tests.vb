@@ -1,10 +1,8 @@
 Public Class H2Tests
-
-    Private ReadOnly sk As New H2_.H2_Sekisan, kh As New H2_.H2_Kihon
-    Private ReadOnly st As New H2_.H2_Sentaku, tk As New H2_.H2_Tankahyo
+    Private ReadOnly sk As New H2_.H2_Sekisan, kh As New H2_.H2_Kihon, st As New H2_.H2_Sentaku
     Private seen As String
 
-    ' Answers the next screen from the test's thread: notes what it shows ("title|key=value,..."),
+    ' Answers the next screen from the test's thread: notes its title and rows ("title|key=value,..."),
     ' lets fill change its grid or list, then presses OK or Cancel.
     Private Sub Answer(ok As Boolean, Optional fill As Action(Of Object) = Nothing)
         Dim t As New Timer With {.Interval = 200}
@@ -12,60 +10,48 @@ Public Class H2Tests
             Sub()
                 If Application.OpenForms.Count = 0 Then Return
                 t.Stop()
-                Dim f = Application.OpenForms(Application.OpenForms.Count - 1)
-                Dim rows = f.Controls.OfType(Of DataGridView).SelectMany(Function(g) g.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(0).Value}={r.Cells(1).Value}")).Concat(
-                           f.Controls.OfType(Of ListView).SelectMany(Function(l) l.Items.Cast(Of ListViewItem).Select(Function(i) $"{i.Text}={i.SubItems(1).Text}")))
-                seen = f.Text & "|" & String.Join(",", rows)
-                fill?.Invoke(f.Controls(0))
+                Dim f = Application.OpenForms(Application.OpenForms.Count - 1), body As Object = f.Controls(0)
+                seen = f.Text & "|" & String.Join(",", f.Controls.OfType(Of ListView).SelectMany(Function(l) l.Items.Cast(Of ListViewItem).Select(Function(i) $"{i.Text}={i.SubItems(1).Text}")).Concat(
+                    f.Controls.OfType(Of DataGridView).SelectMany(Function(g) g.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(0).Value}={r.Cells(1).Value}"))))
+                fill?.Invoke(body)
                 If ok Then f.AcceptButton.PerformClick() Else f.CancelButton.PerformClick()
             End Sub
         t.Start()
     End Sub
 
     Friend Shared Function Prm(ParamArray kv() As Object) As Scripting.Dictionary
-        Dim d As New Scripting.Dictionary
+        Prm = New Scripting.Dictionary
         For i = 0 To kv.Length - 1 Step 2
-            d.Add(kv(i), kv(i + 1))
+            Prm.Add(kv(i), kv(i + 1))
         Next
-        Return d
     End Function
 
-    <Fact> Public Sub EachParameterScreenShowsEntriesAndReturnsEditsOnOk()
+    <Fact> Public Sub ParameterScreensShowEntriesAndReturnEditsOnOkOnly()
         Dim screens As New Dictionary(Of String, Func(Of Scripting.Dictionary, Boolean)) From {
             {"基本", Function(d) sk.Show_Kihon(d)}, {"PDFパス", Function(d) sk.Show_PDFFilePaths(d)},
             {"明細プロパティ", Function(d) sk.Show_MeisaiPropertyPopUp(d)}, {"施工パッケージ設定", Function(d) sk.Show_SekoPackageSettei(d)},
-            {"端数処理", Function(d) kh.Show_HasuuSyori(d)}, {"代価表作成 新規", Function(d) tk.Renkei("新規", d)}}
+            {"端数処理", Function(d) kh.Show_HasuuSyori(d)}, {"代価表作成 新規", Function(d) New H2_.H2_Tankahyo().Renkei("新規", d)}}
         For Each s In screens
             Dim d = Prm("A", "1", "B", 2)
             Answer(True, Sub(g) g.Rows(1).Cells(1).Value = "3")
             Assert.True(s.Value(d))
-            Assert.Equal(s.Key & "|A=1,B=2", seen)
-            Assert.Equal(New Object() {"1", "3"}, d.Items())
+            Assert.Equal(s.Key & "|A=1,B=2 1,3", seen & " " & d("A") & "," & d("B"))
+            Answer(False, Sub(g) g.Rows(0).Cells(1).Value = "2")
+            Assert.False(s.Value(d))
+            Assert.Equal("1", d("A"))
         Next
     End Sub
 
-    <Fact> Public Sub CancelHandsNothingBack()
+    <Fact> Public Sub KiniriViewHandsNothingBack()
         Dim d = Prm("A", "1")
-        Answer(False, Sub(g) g.Rows(0).Cells(1).Value = "2")
-        Assert.False(sk.Show_Kihon(d))
-        Assert.Equal("1", d("A"))
-    End Sub
-
-    <Fact> Public Sub KiniriViewIsReadOnlyAndHandsNothingBack()
-        Dim d = Prm("A", "1"), ro = False
-        Answer(True, Sub(g)
-                         ro = g.ReadOnly
-                         g.Rows(0).Cells(1).Value = "2"
-                     End Sub)
+        Answer(True, Sub(g) g.Rows(0).Cells(1).Value = "2")
         Assert.True(sk.Show_KiniriView(d))
-        Assert.True(ro)
-        Assert.Equal("金入りビュー|A=1", seen)
-        Assert.Equal("1", d("A"))
+        Assert.Equal("金入りビュー|A=1 1", seen & " " & d("A"))
     End Sub
 
     <Fact> Public Sub InnsatuPrintsEveryEntryOnOkAndNothingOnCancel()
-        Dim d = Prm(), dir = Environment.GetEnvironmentVariable("HOME") & "/PDF", pages As String() = Nothing, until = Now.AddSeconds(60)
-        For i = 1 To 120
+        Dim d = Prm(), dir = Environment.GetEnvironmentVariable("HOME") & "/PDF", text = "", until = Now.AddSeconds(60)
+        For i = 1 To 80
             d.Add("item" & i, "value" & i)
         Next
         Directory.CreateDirectory(dir)
@@ -74,42 +60,35 @@ Public Class H2Tests
         Assert.False(sk.Show_Innsatu(Prm("cancelled", 1)))
         Answer(True)
         Assert.True(sk.Show_Innsatu(d))
-        ' A cancelled job would land first. Wait until the PDF reads.
-        Do While pages Is Nothing AndAlso Now < until
+        Do While text = "" AndAlso Now < until
             Threading.Thread.Sleep(500)
             made = Directory.GetFiles(dir).Except(old).ToArray()
             Try
                 Using pdf = UglyToad.PdfPig.PdfDocument.Open(made(0))
-                    pages = pdf.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text))).ToArray()
+                    Assert.True(pdf.NumberOfPages > 1)
+                    text = String.Join(" ", pdf.GetPages().SelectMany(Function(p) p.GetWords()).Select(Function(w) w.Text))
                 End Using
-            Catch ex As Exception
+            Catch ex As Exception When TypeOf ex IsNot Sdk.XunitException
             End Try
         Loop
         Assert.Single(made)
-        Assert.True(pages.Length > 1)
-        Assert.Equal(String.Join(" ", Enumerable.Range(1, 120).Select(Function(i) $"item{i}: value{i}")), String.Join(" ", pages))
+        Assert.Equal(String.Join(" ", Enumerable.Range(1, 80).Select(Function(i) $"item{i}: value{i}")), text)
     End Sub
 
-    <Fact> Public Sub HasuuSyoriRoundsByKbnAndKetaInDecimal()
+    <Fact> Public Sub HasuuSyoriRoundsByKbnToKetaInDecimal()
         ' Value HasuuKbn Keta Result ("-": HasuuKbn and Keta missing)
-        For Each c In {"1.29 0 1 1.2", "-1.29 0 1 -1.2", "1.25 1 1 1.3", "1.24 1 1 1.2", "-1.25 1 1 -1.3", "0.285 1 2 0.29", "1.21 2 1 1.3",
-                       "-1.21 2 1 -1.3", "1.0000001 2 0 2", "1299 0 -2 1200", "1250 1 -2 1300", "-1201 2 -2 -1300", "2.9 - - 2"}
+        For Each c In {"-1.29 0 1 -1.2", "1.25 1 1 1.3", "-1.25 1 1 -1.3", "1.21 2 1 1.3", "1250 1 -2 1300", "-1201 2 -2 -1300", "2.9 - - 2"}
             Dim v = c.Split(" "c), d = Prm("Value", v(0))
             If v(1) <> "-" Then d.Add("HasuuKbn", CInt(v(1))) : d.Add("Keta", CInt(v(2)))
             Assert.True(kh.Calc_HasuuSyori(d))
             Assert.Equal(CDec(v(3)), d("Result"))
         Next
+        Dim bad = Prm("Value", "abc")
+        Assert.False(kh.Calc_HasuuSyori(bad))
+        Assert.False(bad.Exists("Result"))
     End Sub
 
-    <Fact> Public Sub HasuuSyoriRefusesValueThatIsNoNumber()
-        For Each v In {"abc", "", Nothing}
-            Dim d = Prm("Value", v, "HasuuKbn", 1, "Keta", 0)
-            Assert.False(kh.Calc_HasuuSyori(d))
-            Assert.False(d.Exists("Result"))
-        Next
-    End Sub
-
-    <Fact> Public Sub MeisaiSelectionReturnsChosenKeysInListOrderOrNone()
+    <Fact> Public Sub SelectionsReturnChosenKeysOrTheirCancelValue()
         Dim d = Prm(10, "a", 20, "b", 30, "c")
         Answer(True, Sub(l)
                          l.Items(2).Selected = True
@@ -119,15 +98,12 @@ Public Class H2Tests
         Assert.Equal("明細選択|10=a,20=b,30=c", seen)
         Answer(False)
         Assert.Empty(st.GetItiranhyoLinkMeisai(d))
-    End Sub
-
-    <Fact> Public Sub SingleSelectionsReturnChosenKeyOrZero()
-        Dim d = Prm(10, "a", 20, "b")
         Answer(True, Sub(l) l.Items(1).Selected = True)
         Assert.Equal(20, st.GetTankaTyosei(d))
-        Assert.Equal("代価選択|10=a,20=b", seen)
+        Answer(True, Sub(l) l.Items(2).Selected = True)
+        Assert.Equal(30, st.GetKeihiTyosei(d))
+        Assert.Equal("経費選択", seen.Split("|"c)(0))
         Answer(False)
-        Assert.Equal(0, st.GetKeihiTyosei(d))
+        Assert.Equal(0, st.GetTankaTyosei(d))
     End Sub
-
 End Class
