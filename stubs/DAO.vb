@@ -256,14 +256,12 @@ Public Class TableDefs : Inherits DAOCollection(Of TableDef)
         List.Remove(td)
     End Sub
 
-    ' Reads the tables again from the file; a table that is still there keeps its TableDef object.
+    ' Reads the list of tables again from the file; a table that is still there keeps its TableDef.
     Public Sub Refresh()
         Dim old = List.ToArray()
         List.Clear()
         For Each r In m_Database.Query("SELECT name FROM sqlite_master WHERE type = 'table' AND substr(name, 1, 7) <> 'sqlite_' ORDER BY name").Data
-            Dim td = If(Array.Find(old, Function(t) t.Name = r(0)), New TableDef With {.Name = r(0)})
-            td.Load(m_Database)
-            List.Add(td)
+            List.Add(If(Array.Find(old, Function(t) t.Name = r(0)), New TableDef(m_Database, r(0))))
         Next
     End Sub
 End Class
@@ -304,27 +302,24 @@ Public Class TableDef
         Return String.Join(", ", Fields.List.Select(Function(f) f.Sql()))
     End Function
 
-    ' Reads the columns and indexes from the file; those still there keep their objects, and with
-    ' them what the file doesn't hold.
-    Friend Sub Load(db As Database)
+    Public Sub New()
+    End Sub
+
+    ' A table of the file, with its columns and indexes.
+    Friend Sub New(db As Database, name As String)
         Database = db
-        Dim oldFields = Fields.List.ToArray(), oldIndexes = Indexes.List.ToArray()
-        Fields.List.Clear()
+        m_Name = name
         For Each r In db.Query("SELECT name, type, ""notnull"", dflt_value FROM pragma_table_info(@p0)", m_Name).Data
-            Dim f = If(Array.Find(oldFields, Function(x) x.Name = r(0)), New Field(r(0), Nothing, Nothing))
+            Dim f As New Field(r(0), Nothing, Nothing)
             f.Declare(r(1))
             f.m_Required = r(2) <> 0
             f.DefaultValue = If(IsDBNull(r(3)), Nothing, r(3))
             f.Table = Me
             Fields.List.Add(f)
         Next
-        Indexes.List.Clear()
         For Each r In db.Query("SELECT name, ""unique"" FROM pragma_index_list(@p0) WHERE origin = 'c'", m_Name).Data
             Dim sqlName As String = r(0)
-            Dim idx = If(Array.Find(oldIndexes, Function(x) x.SqlName = sqlName), New Index With {.Name = Mid(sqlName, InStr(sqlName, ".") + 1)})
-            idx.SqlName = sqlName
-            idx.Unique = r(1) <> 0
-            idx.Fields.List.Clear()
+            Dim idx As New Index With {.Name = Mid(sqlName, InStr(sqlName, ".") + 1), .SqlName = sqlName, .Unique = r(1) <> 0}
             For Each c In db.Query("SELECT name FROM pragma_index_info(@p0) ORDER BY seqno", sqlName).Data
                 idx.Fields.List.Add(New Field(c(0), Nothing, Nothing))
             Next

@@ -7,7 +7,7 @@ Namespace PriceService
         Private m_Rows As String()()
 
         Public Sub Start(prefix As String)
-            Dim file = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(New Uri(GetType(WebKenServer).Assembly.CodeBase).LocalPath), "WebKenData.tsv")
+            Dim file = Path.Combine(Path.GetDirectoryName(New Uri(GetType(WebKenServer).Assembly.CodeBase).LocalPath), "WebKenData.tsv")
             m_Rows = (From l In System.IO.File.ReadAllLines(file) Where l <> "" Select l.Split(vbTab)).ToArray()
             m_Listener.Prefixes.Add(prefix)
             m_Listener.Start()
@@ -20,13 +20,13 @@ Namespace PriceService
 
         Private Sub Answer(ar As IAsyncResult)
             If Not m_Listener.IsListening Then Return
-            Dim c = m_Listener.EndGetContext(ar), q = c.Request.QueryString, cols = m_Rows(0), text As String
+            Dim c = m_Listener.EndGetContext(ar), q = c.Request.QueryString, cols = m_Rows(0)
             m_Listener.BeginGetContext(AddressOf Answer, Nothing)
-            Dim bad = q.AllKeys.Where(Function(k) Array.IndexOf(cols, k) < 0).ToArray()
-            Dim row = If(bad.Any(), Nothing, m_Rows.Skip(1).FirstOrDefault(Function(r) q.AllKeys.All(Function(k) r(Array.IndexOf(cols, k)) = q(k))))
-            If bad.Any() Then
+            Dim bad = q.AllKeys.Where(Function(k) Not cols.Contains(k)).ToArray()
+            Dim row = m_Rows.Skip(1).FirstOrDefault(Function(r) bad.Length = 0 AndAlso q.AllKeys.All(Function(k) r(Array.IndexOf(cols, k)) = q(k)))
+            Dim text = "項目がありません: " & String.Join(", ", bad)
+            If bad.Length > 0 Then
                 c.Response.StatusCode = 400
-                text = "項目がありません: " & String.Join(", ", bad)
             ElseIf row Is Nothing Then
                 c.Response.StatusCode = 404
                 text = "該当する資材がありません。"

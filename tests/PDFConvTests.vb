@@ -1,44 +1,34 @@
-Imports UglyToad.PdfPig
-
 Public Class PDFConvTests
-    Private ReadOnly m_Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+    Private ReadOnly m_Dir As String = Directory.CreateDirectory(Path.GetTempFileName() & ".d").FullName
     Private ReadOnly m_Import As New PDFConv_.PDFConv_MDB_T400
 
-    ' <id>.pdf: two pages, two lines each.
-    Private Sub WritePdf(id As String)
-        Dim builder As New Writer.PdfDocumentBuilder()
-        Dim font = builder.AddStandard14Font(Fonts.Standard14Fonts.Standard14Font.Helvetica)
-        For Each page In {1, 2}
-            Dim p = builder.AddPage(Content.PageSize.A4)
-            p.AddText("Page " & page & " top", 12, New Core.PdfPoint(50, 700), font)
-            p.AddText("Page " & page & " bottom", 12, New Core.PdfPoint(50, 600), font)
-        Next
-        File.WriteAllBytes(Path.Combine(m_Dir, id & ".pdf"), builder.Build())
-    End Sub
-
-    Private Function Read(reader As Object, id As String) As MSXML2.DOMDocument
-        Dim prm As New Scripting.Dictionary
-        prm.Add("AppPath", m_Dir)
-        prm.Add("ID", id)
-        Read = New MSXML2.DOMDocument
-        Read.LoadXml("<old/>")
-        Dim found As Boolean = reader.DataGetVB6(Read, prm)
-        Assert.Equal(Read.SelectNodes("/T400/Line").Count > 0, found)
+    ' The lines of id that reader's DataGetVB6 loads, checked against what it returns.
+    Private Function Read(reader As Object, id As String) As String
+        Dim prm = H2Tests.Prm("AppPath", m_Dir, "ID", id), xml As New MSXML2.DOMDocument
+        xml.LoadXml("<old/>")
+        Dim found As Boolean = reader.DataGetVB6(xml, prm)
+        Assert.Equal(xml.SelectNodes("/T400/Line").Count > 0, found)
+        Return xml.OuterXml
     End Function
 
     <Fact> Public Sub PdfIsImportedReadBackAndDeleted()
-        WritePdf("A1")
-        WritePdf("B2")
-        Assert.True(m_Import.UserT400Import(m_Dir, "B2"))
+        For Each id In {"A1", "B2"}
+            Dim pdf As New UglyToad.PdfPig.Writer.PdfDocumentBuilder()
+            Dim font = pdf.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica)
+            For Each page In {1, 2}
+                pdf.AddPage(UglyToad.PdfPig.Content.PageSize.A4).AddText(page & " top", 12, New UglyToad.PdfPig.Core.PdfPoint(50, 700), font)
+                pdf.Pages(page).AddText(page & " bottom", 12, New UglyToad.PdfPig.Core.PdfPoint(50, 600), font)
+            Next
+            File.WriteAllBytes(Path.Combine(m_Dir, id & ".pdf"), pdf.Build())
+            Assert.True(m_Import.UserT400Import(m_Dir, id))
+        Next
         Assert.True(m_Import.UserT400Import(m_Dir, "A1"))
-        Assert.True(m_Import.UserT400Import(m_Dir, "A1"))
-        Dim expected = "<T400 ID=""A1""><Line Page=""1"" No=""1"">Page 1 top</Line><Line Page=""1"" No=""2"">Page 1 bottom</Line>" &
-            "<Line Page=""2"" No=""1"">Page 2 top</Line><Line Page=""2"" No=""2"">Page 2 bottom</Line></T400>"
-        Assert.Equal(expected, Read(New FX_.FX_DataOperator_G2, "A1").OuterXml)
-        Assert.Equal(expected, Read(New FX_.FX_DataOperator_GI, "A1").OuterXml)
+        Dim lines = "<Line Page=""1"" No=""1"">1 top</Line><Line Page=""1"" No=""2"">1 bottom</Line><Line Page=""2"" No=""1"">2 top</Line><Line Page=""2"" No=""2"">2 bottom</Line></T400>"
+        Assert.Equal("<T400 ID=""A1"">" & lines, Read(New FX_.FX_DataOperator_G2, "A1"))
+        Assert.Equal("<T400 ID=""A1"">" & lines, Read(New FX_.FX_DataOperator_GI, "A1"))
         Assert.True(m_Import.UserT400Delete())
-        Assert.Equal("<T400 ID=""A1"" />", Read(New FX_.FX_DataOperator_G2, "A1").OuterXml)
-        Assert.Equal(4, Read(New FX_.FX_DataOperator_G2, "B2").SelectNodes("/T400/Line").Count)
+        Assert.Equal("<T400 ID=""A1"" />", Read(New FX_.FX_DataOperator_G2, "A1"))
+        Assert.Equal("<T400 ID=""B2"">" & lines, Read(New FX_.FX_DataOperator_G2, "B2"))
     End Sub
 
     <Fact> Public Sub NothingToImportOrDeleteGivesFalse()
@@ -48,10 +38,8 @@ Public Class PDFConvTests
     End Sub
 
     <Fact> Public Sub EachFormatIsEncryptedWithItsOwnKey()
-        Dim doc As New MSXML2.DOMDocument
+        Dim doc As New MSXML2.DOMDocument, exporter As New FX_.FX_DataOperator_GI, ksdx = "", tom = Path.Combine(m_Dir, "out.tom")
         doc.LoadXml("<T400 ID=""A1""><Line Page=""1"" No=""1"">text</Line></T400>")
-        Dim exporter As New FX_.FX_DataOperator_GI
-        Dim ksdx = "", tom = Path.Combine(m_Dir, "out.tom")
         Assert.True(exporter.Encrypt_KSDXFileVB6(doc, ksdx))
         Assert.True(exporter.Encrypt_TOMFileVB6(doc, tom))
         Assert.Equal(".ksdx", Path.GetExtension(ksdx))

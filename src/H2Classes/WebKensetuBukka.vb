@@ -18,34 +18,21 @@ Namespace Global.H2Classes.WebKen
 #End Region
 
 #Region "GetWebKenTankaData"
-        ' 価格サービスの掲載内容を取得する: dicKey の全項目を条件に問い合わせ、答えの「名前<TAB>値」を dicKey に入れる.
+        ' 価格サービスの掲載内容を取得する: dicKey の全項目で問い合わせ、答えの「名前<TAB>値」を dicKey に入れる.
         Public Function GetWebKenTankaData(ByRef dicKey As Scripting.Dictionary, ByRef ErrorMessage As String) As Boolean
-            If dicKey.Count = 0 Then
-                ErrorMessage = "検索キーが指定されていません。"
-                Return False
-            End If
-            Dim values = dicKey.Items(), query = String.Join("&", dicKey.Keys().Select(Function(k, i) Uri.EscapeDataString(k) & "=" & Uri.EscapeDataString(values(i))))
-            Dim req = System.Net.WebRequest.Create(System.Configuration.ConfigurationManager.AppSettings("WebKenUrl") & "?" & query)
-            Dim res As System.Net.HttpWebResponse
+            ErrorMessage = "検索キーが指定されていません。"
+            If dicKey.Count = 0 Then Return False
+            Dim values = dicKey.Items(), body As String
+            Dim url = System.Configuration.ConfigurationManager.AppSettings("WebKenUrl") & "?" & String.Join("&", dicKey.Keys().Select(Function(k, i) Uri.EscapeDataString(k) & "=" & Uri.EscapeDataString(values(i))))
             Try
-                res = req.GetResponse()
-            Catch ex As System.Net.WebException When ex.Response IsNot Nothing
-                res = ex.Response
+                body = New System.Net.WebClient With {.Encoding = System.Text.Encoding.UTF8}.DownloadString(url)
             Catch ex As System.Net.WebException
-                ErrorMessage = ex.Message
+                ErrorMessage = If(ex.Response Is Nothing, ex.Message, New StreamReader(ex.Response.GetResponseStream()).ReadToEnd())
                 Return False
             End Try
-            Using reader As New System.IO.StreamReader(res.GetResponseStream(), System.Text.Encoding.UTF8)
-                Dim body = reader.ReadToEnd()
-                If res.StatusCode <> System.Net.HttpStatusCode.OK Then
-                    ErrorMessage = body
-                    Return False
-                End If
-                For Each line In body.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim nv = line.TrimEnd(vbCr).Split(vbTab)
-                    dicKey(nv(0)) = nv(1)
-                Next
-            End Using
+            For Each line In body.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                dicKey(line.Split(vbTab)(0)) = line.Split(vbTab)(1)
+            Next
             ErrorMessage = ""
             Return True
         End Function
