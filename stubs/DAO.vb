@@ -27,11 +27,9 @@ Public Class DAOCollection(Of T)
     Implements IEnumerable
     Friend ReadOnly List As New List(Of T)
 
-    Public ReadOnly Property Count() As Integer
-        Get
-            Return List.Count
-        End Get
-    End Property
+    Public Function Count() As Integer
+        Return List.Count
+    End Function
 
     Default Public ReadOnly Property Item(Index As Object) As T
         Get
@@ -208,24 +206,20 @@ Public Class Database
         Return New QueryDef With {.Name = Name, .SQL = SQLText}
     End Function
 
-    Public ReadOnly Property TableDefs() As TableDefs
-        Get
-            If m_TableDefs Is Nothing Then
-                m_TableDefs = New TableDefs(Me)
-                m_TableDefs.Refresh()
-            End If
-            Return m_TableDefs
-        End Get
-    End Property
+    Public Function TableDefs() As TableDefs
+        If m_TableDefs Is Nothing Then
+            m_TableDefs = New TableDefs(Me)
+            m_TableDefs.Refresh()
+        End If
+        Return m_TableDefs
+    End Function
 
-    Public ReadOnly Property QueryDefs() As QueryDefs
-        Get
-            QueryDefs = New QueryDefs(Me)
-            For Each r In Query("SELECT name, sql FROM sqlite_master WHERE type = 'view'").Data
-                QueryDefs.List.Add(New QueryDef With {.Name = r(0), .SQL = Mid(r(1), InStr(1, r(1), " AS ", CompareMethod.Text) + 4)})
-            Next
-        End Get
-    End Property
+    Public Function QueryDefs() As QueryDefs
+        QueryDefs = New QueryDefs(Me)
+        For Each r In Query("SELECT name, sql FROM sqlite_master WHERE type = 'view'").Data
+            QueryDefs.List.Add(New QueryDef With {.Name = r(0), .SQL = Mid(r(1), InStr(1, r(1), " AS ", CompareMethod.Text) + 4)})
+        Next
+    End Function
 
     Public Sub Close()
         m_Connection.Close()
@@ -390,11 +384,9 @@ Public Class Field
         Return Q(m_Name) & " " & TypeNames(_Type) & If(_Type = 10, "(" & m_Size & ")", "") & If(m_Required, " NOT NULL", "") & If(Len(DefaultValue & "") > 0, " DEFAULT " & DefaultValue, "")
     End Function
 
-    Private ReadOnly Property InFile() As Boolean
-        Get
-            Return Table?.Database IsNot Nothing
-        End Get
-    End Property
+    Private Function InFile() As Boolean
+        Return Table?.Database IsNot Nothing
+    End Function
 
     Public Property Name() As String
         Get
@@ -435,11 +427,9 @@ Public Class Field
         End Set
     End Property
 
-    Public ReadOnly Property FieldSize() As Integer
-        Get
-            Return Len(Value & "")
-        End Get
-    End Property
+    Public Function FieldSize() As Integer
+        Return Len(Value & "")
+    End Function
 End Class
 
 Public Class Indexes : Inherits DAOCollection(Of Index)
@@ -551,30 +541,22 @@ Public Class Recordset
         m_Buffer(ordinal) = value
     End Sub
 
-    Public ReadOnly Property BOF() As Boolean
-        Get
-            Return Not m_Deleted AndAlso (m_Position < 0 OrElse m_Rows.Count = 0)
-        End Get
-    End Property
+    Public Function BOF() As Boolean
+        Return Not m_Deleted AndAlso (m_Position < 0 OrElse m_Rows.Count = 0)
+    End Function
 
-    Public ReadOnly Property EOF() As Boolean
-        Get
-            Return Not m_Deleted AndAlso m_Position >= m_Rows.Count
-        End Get
-    End Property
+    Public Function EOF() As Boolean
+        Return Not m_Deleted AndAlso m_Position >= m_Rows.Count
+    End Function
 
     ' A table-type recordset knows all its records; a dynaset or snapshot those visited so far.
-    Public ReadOnly Property RecordCount() As Integer
-        Get
-            Return If(Type = 1, m_Rows.Count, m_Seen)
-        End Get
-    End Property
+    Public Function RecordCount() As Integer
+        Return If(Type = 1, m_Rows.Count, m_Seen)
+    End Function
 
-    Public ReadOnly Property Updatable() As Boolean
-        Get
-            Return m_Table IsNot Nothing AndAlso Type <> 4 AndAlso Not m_Database.IsReadOnly
-        End Get
-    End Property
+    Public Function Updatable() As Boolean
+        Return m_Table IsNot Nothing AndAlso Type <> 4 AndAlso Not m_Database.IsReadOnly
+    End Function
 
     Public Sub MoveFirst()
         If m_Rows.Count = 0 Then Fail(3021, NoRecord)
@@ -605,11 +587,9 @@ Public Class Recordset
         End Set
     End Property
 
-    Public ReadOnly Property LastModified() As Byte()
-        Get
-            Return BitConverter.GetBytes(CLng(m_LastModified))
-        End Get
-    End Property
+    Public Function LastModified() As Byte()
+        Return BitConverter.GetBytes(CLng(m_LastModified))
+    End Function
 
     ' The index of a table-type recordset: its records then come in that index's order.
     Public Property Index() As String
@@ -624,27 +604,15 @@ Public Class Recordset
         End Set
     End Property
 
+    ' SQLite finds the first record (for "<" and "<=" the last) whose index fields compare so with the keys.
     Public Sub Seek(Comparison As String, ParamArray Keys() As Object)
         If Type <> 1 OrElse m_Index Is Nothing Then Fail(3251, NotSupported)
-        Dim cols = m_Database.TableDefs(m_Table).Indexes(m_Index).Fields.List.Select(Function(f) Fields(f.Name).Ordinal).ToArray()
-        Dim keyCount = Math.Min(cols.Length, Keys.TakeWhile(Function(k) k IsNot Nothing).Count())
-        Dim hits = Enumerable.Range(0, m_Rows.Count).Where(
-            Function(i)
-                Dim c = 0
-                For k = 0 To keyCount - 1
-                    c = Compare(m_Rows(i)(cols(k)), Keys(k))
-                    If c <> 0 Then Exit For
-                Next
-                Return (c = 0 And Comparison.Contains("=")) Or (c > 0 And Comparison.StartsWith(">")) Or (c < 0 And Comparison.StartsWith("<"))
-            End Function).DefaultIfEmpty(-1)
-        Found(If(Comparison.StartsWith("<"), hits.Last(), hits.First()))
+        Dim given = Keys.TakeWhile(Function(k) k IsNot Nothing).ToArray()
+        Dim cols = m_Database.TableDefs(m_Table).Indexes(m_Index).Fields.List.Take(given.Length).Select(Function(f) Q(f.Name))
+        Dim order = String.Join(", ", cols.Select(Function(c) c & If(Comparison.StartsWith("<"), " DESC", "")))
+        Dim hit = m_Database.Query("SELECT rowid FROM " & Q(m_Table) & " WHERE (" & String.Join(", ", cols) & ") " & Comparison & " (" & String.Join(", ", given.Select(Function(k, i) "@p" & i)) & ") ORDER BY " & order & " LIMIT 1", given).Data
+        Found(If(hit.Count = 0, -1, m_Rows.FindIndex(Function(r) r(0) = hit(0)(0))))
     End Sub
-
-    Private Shared Function Compare(a As Object, b As Object) As Integer
-        If IsDBNull(a) Then Return -1
-        If TypeOf a Is String Then Return String.Compare(a, CStr(b), True)
-        Return Comparer.Default.Compare(a, Convert.ChangeType(b, a.GetType()))
-    End Function
 
     ' The criteria (Jet's WHERE syntax) are tried by SQLite on each row, its values as parameters.
     Public Sub FindFirst(Criteria As String)

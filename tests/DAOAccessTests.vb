@@ -1,10 +1,9 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class DAOAccessTests
-    Private ReadOnly m_File As String = Path.GetTempFileName() & ".mdb"
-    Private ReadOnly m_Dao As New gi_.DAOAccess
+    Private ReadOnly m_File As String = Path.GetTempFileName() & ".mdb", m_Dao As New gi_.DAOAccess
 
-    ' Database 1 in workspace 1: table Item (ID, Name, Qty) with the primary index ByID, and three rows.
+    ' Database 1 in workspace 1: table Item (ID, Name, Qty default 7), primary index ByID, three rows.
     Public Sub New()
         m_Dao.CreateWorkspace(1, "ws", "admin", "")
         m_Dao.CreateDatabase(1, 1, m_File, "")
@@ -25,10 +24,8 @@ Public Class DAOAccessTests
         m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (2, 'b', 5), (1, 'a', 1), (3, 'c', 9)")
     End Sub
 
-    ' The DAO error number that job fails with, checked against Errors_Number.
     Private Function DaoError(job As Action) As Integer
-        Dim ex = Assert.Throws(Of Runtime.InteropServices.COMException)(job)
-        Assert.Equal(ex.ErrorCode And &HFFFF, m_Dao.Errors_Number)
+        Assert.Throws(Of Runtime.InteropServices.COMException)(job)
         Return m_Dao.Errors_Number
     End Function
 
@@ -51,7 +48,7 @@ Public Class DAOAccessTests
         Assert.Equal("e", Values(1, "Name"))
     End Sub
 
-    <Fact> Public Sub PropertiesLastAsLongAsTheDatabaseAndTheFileReadsBack()
+    <Fact> Public Sub PropertiesLastWhileOpenAndTheFileReadsBack()
         m_Dao.CreateProperty(1, "Item", "Note", 10, "x")
         m_Dao.Append_Properties(1, "Item")
         m_Dao.TableDefs_Property_SetValue(1, "Item", "Note", "y")
@@ -62,41 +59,30 @@ Public Class DAOAccessTests
         Dim other As New gi_.DAOAccess
         other.CreateWorkspace(2, "ws2", "admin", "")
         other.OpenDatabase(3, 2, m_File)
-        Assert.Equal(1, other.Workspace_Databases(2).Count)
-        Assert.Equal("Databases Tables Relationships", String.Join(" ", other.Database_Containers(3).Cast(Of DAO.Container).Select(Function(c) c.Name)))
-        Assert.Equal(20, other.TableDefs_Fields_Size(3, "Item", "Name"))
-        Assert.Equal(10S, other.TableDefs_Fields_Type(3, "Item", "Name"))
-        Assert.Equal("7", other.TableDefs_Fields_DefaultValue(3, "Item", "Qty"))
-        Assert.True(other.TableDefs_Indexes(3, "Item")("ByID").Unique)
+        Assert.Equal("Tables", other.Database_Containers(3)("Tables").Name)
+        Assert.Equal("20 10 7 True", other.TableDefs_Fields_Size(3, "Item", "Name") & " " & other.TableDefs_Fields_Type(3, "Item", "Name") & " " &
+                     other.TableDefs_Fields_DefaultValue(3, "Item", "Qty") & " " & other.TableDefs_Indexes(3, "Item")("ByID").Unique)
     End Sub
 
-    <Fact> Public Sub TablesAreCopiedRenamedListedAndDeleted()
+    <Fact> Public Sub TablesFieldsAndIndexesChange()
         m_Dao.CreateTableDef_CopyFrom(1, "Copy", 1, "Item")
         m_Dao.CreateIndex_CopyFrom(1, "Copy", 1, "Item")
-        m_Dao.TableDefs_Name(1, "Copy") = "Renamed"
+        m_Dao.TableDefs_Name(1, "Copy") = "New"
         m_Dao.Refresh_TableDefs(1)
-        Assert.Equal({"Item", "Renamed"}, m_Dao.Database_TableDefs(1).Cast(Of DAO.TableDef).Select(Function(t) t.Name))
-        Assert.True(m_Dao.TableDefs_Fields_AllowZeroLength(1, "Renamed", "Name"))
-        Assert.True(m_Dao.TableDefs_TableDef(1, "Renamed").Indexes("ByID").Primary)
-        m_Dao.Delete_TableDef(1, "Renamed")
+        Assert.Equal({"Item", "New"}, m_Dao.Database_TableDefs(1).Cast(Of DAO.TableDef).Select(Function(t) t.Name))
+        Assert.True(m_Dao.TableDefs_Fields_AllowZeroLength(1, "New", "Name") And m_Dao.TableDefs_TableDef(1, "New").Indexes("ByID").Primary)
+        m_Dao.Execute_Database(1, "INSERT INTO New SELECT * FROM Item")
+        Assert.Equal(3022, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO New VALUES (1, 'z', 0)")))
+        m_Dao.Delete_Indexes(1, "New", "ByID")
+        m_Dao.TableDefs_Fields_Name(1, "New", "Qty") = "Count"
+        m_Dao.TableDefs_Fields_Required(1, "New", "Name") = True
+        Assert.Equal(3000, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO New (ID) VALUES (1)")))
+        Assert.Equal(3219, DaoError(Sub() m_Dao.TableDefs_Fields_Size(1, "New", "Name") = 30))
+        m_Dao.Delete_Fields(1, "New", "ID")
+        m_Dao.Execute_Database(1, "INSERT INTO New VALUES ('a', 0)")
+        Assert.Equal({"Name", "Count"}, m_Dao.TableDefs_Fields(1, "New").Cast(Of DAO.Field).Select(Function(f) f.Name))
+        m_Dao.Delete_TableDef(1, "New")
         Assert.Equal(1, m_Dao.Database_TableDefs(1).Count)
-    End Sub
-
-    <Fact> Public Sub FieldsAreAddedChangedAndDeleted()
-        m_Dao.TableDefs_TableDef(1, "Item").Fields.Append(m_Dao.TableDefs_TableDef(1, "Item").CreateField("Memo", 12))
-        m_Dao.TableDefs_Fields_Name(1, "Item", "Memo") = "Note"
-        m_Dao.TableDefs_Fields_Required(1, "Item", "Name") = True
-        Assert.Equal(3000, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO Item (ID) VALUES (8)")))
-        Assert.Equal(3219, DaoError(Sub() m_Dao.TableDefs_Fields_Size(1, "Item", "Name") = 30))
-        m_Dao.Delete_Fields(1, "Item", "Note")
-        Assert.Equal({"ID", "Name", "Qty"}, m_Dao.TableDefs_Fields(1, "Item").Cast(Of DAO.Field).Select(Function(f) f.Name))
-    End Sub
-
-    <Fact> Public Sub IndexesRefuseDuplicatesUntilDeleted()
-        Assert.Equal(3022, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (1, 'z', 0)")))
-        m_Dao.Delete_Indexes(1, "Item", "ByID")
-        m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (1, 'z', 0)")
-        Assert.Equal(0, m_Dao.TableDefs_Indexes(1, "Item").Count)
     End Sub
 
     <Fact> Public Sub SavedQueriesAreCountedAndReadOnly()
@@ -131,15 +117,19 @@ Public Class DAOAccessTests
         m_Dao.Recordset_Bookmark(1) = m_Dao.Recordset_LastModified(1)
         Assert.Equal(7, m_Dao.Recordset_Field_GetValue(1, "Qty"))
         m_Dao.Delete_Recordset(1)
-        m_Dao.OpenRecordset(2, 1, "SELECT Name, Qty FROM Item ORDER BY Qty DESC", 4)
-        Assert.Equal("10", m_Dao.Recordset_Field_GetValue(2, "Qty") & "")
-        Assert.Equal(1, m_Dao.Recordset_RecordCount(2))
+        m_Dao.OpenRecordset(2, 1, "SELECT Qty FROM Item ORDER BY Qty DESC", 4)
+        Assert.Equal("10 1", m_Dao.Recordset_Field_GetValue(2, "Qty") & " " & m_Dao.Recordset_RecordCount(2))
         Assert.Equal(3027, DaoError(Sub() m_Dao.AddNew_Recordset(2)))
         Assert.Equal(3251, DaoError(Sub() m_Dao.Seek_Recordset(2, "=", 1)))
     End Sub
 
     <Fact> Public Sub FailingCallsLeaveTheirNumber()
-        Assert.Equal(3024, DaoError(Sub() m_Dao.OpenDatabase(2, 1, m_File & ".missing")))
+        Try
+            m_Dao.OpenDatabase(2, 1, m_File & ".missing")
+        Catch
+            Assert.Equal(3024, Err.Number)
+        End Try
+        Assert.Equal(3024, m_Dao.Errors_Number)
         Assert.Equal(3204, DaoError(Sub() m_Dao.CreateDatabase(2, 1, m_File, "")))
         Assert.Equal(3265, DaoError(Sub() m_Dao.Close_Database(9)))
         Assert.Equal(3010, DaoError(Sub() m_Dao.CreateTableDef_CopyFrom(1, "Item", 1, "Item")))

@@ -1,77 +1,77 @@
 Namespace Global.H2
 
 #Region "パラメータ画面"
-    '○ 全てのパラメータ画面を賄う共通フォーム (項目名と値の一覧).
-    Public Class PrmForm
-        Inherits Form
-        Private ReadOnly m_Grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False,
-            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
+'○ 全てのパラメータ画面を賄う共通フォーム (項目名と値の一覧).
+Public Class PrmForm
+    Inherits Form
+    Private ReadOnly m_Grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False,
+        .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
 
-        ' 開いて、OK なら表示中の値を sdicPrm に戻す. view は読み取り専用で何も戻さない.
-        Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, Optional view As Boolean = False) As Boolean
-            Using f As New PrmForm
-                With f.m_Grid
-                    .Columns.Add("Name", "項目")
-                    .Columns.Add("Value", "値")
-                    .Columns(0).ReadOnly = True
-                    .ReadOnly = view
-                    For Each k In sdicPrm.Keys
-                        .Rows.Add(k, sdicPrm(k))
-                    Next
-                End With
-                If Not FormParts.Open(f, title, f.m_Grid) Then Return False
-                f.m_Grid.EndEdit()
-                If Not view Then
-                    For Each r As DataGridViewRow In f.m_Grid.Rows
-                        sdicPrm(r.Cells(0).Value) = r.Cells(1).Value
-                    Next
-                End If
-                Return True
-            End Using
-        End Function
-    End Class
+    ' 開いて、OK なら表示中の値を sdicPrm に戻す. view は読み取り専用で何も戻さない.
+    Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, Optional view As Boolean = False) As Boolean
+        Using f As New PrmForm
+            With f.m_Grid
+                .Columns.Add("Name", "項目")
+                .Columns.Add("Value", "値")
+                .Columns(0).ReadOnly = True
+                .ReadOnly = view
+                For Each k In sdicPrm.Keys
+                    .Rows.Add(k, sdicPrm(k))
+                Next
+            End With
+            If Not FormParts.Open(f, title, f.m_Grid) Then Return False
+            f.m_Grid.EndEdit()
+            If Not view Then
+                For Each r As DataGridViewRow In f.m_Grid.Rows
+                    sdicPrm(r.Cells(0).Value) = r.Cells(1).Value
+                Next
+            End If
+            Return True
+        End Using
+    End Function
+End Class
 #End Region
 
 #Region "一覧選択画面"
-    '○ 選択画面の共通フォーム: 行ごとにキー (数値) と名称.
-    Public Class ListForm
-        Inherits Form
-        Private ReadOnly m_List As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HideSelection = False}
+'○ 選択画面の共通フォーム: 行ごとにキー (数値) と名称.
+Public Class ListForm
+    Inherits Form
+    Private ReadOnly m_List As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HideSelection = False}
 
-        ' 選んだ行のキーを一覧の順に返す. キャンセルは空の配列.
-        Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, multi As Boolean) As Integer()
-            Using f As New ListForm
-                With f.m_List
-                    .MultiSelect = multi
-                    .Columns.Add("キー", 60)
-                    .Columns.Add("名称", 300)
-                    For Each k In sdicPrm.Keys
-                        .Items.Add(New ListViewItem({CStr(k), CStr(sdicPrm(k))}))
-                    Next
-                End With
-                If Not FormParts.Open(f, title, f.m_List) Then Return New Integer() {}
-                Return (From i As ListViewItem In f.m_List.Items Where i.Selected Select CInt(i.Text)).ToArray()
-            End Using
-        End Function
-    End Class
+    ' 選んだ行のキーを一覧の順に返す. キャンセルは空の配列.
+    Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, multi As Boolean) As Integer()
+        Using f As New ListForm
+            With f.m_List
+                .MultiSelect = multi
+                .Columns.Add("キー", 60)
+                .Columns.Add("名称", 300)
+                For Each k In sdicPrm.Keys
+                    .Items.Add(New ListViewItem({CStr(k), CStr(sdicPrm(k))}))
+                Next
+            End With
+            If Not FormParts.Open(f, title, f.m_List) Then Return New Integer() {}
+            Return (From i As ListViewItem In f.m_List.Items Where i.Selected Select CInt(i.Text)).ToArray()
+        End Using
+    End Function
+End Class
 #End Region
 
 #Region "共通部品"
-    Friend Module FormParts
-        ' 本体と OK・キャンセルを並べてモーダルで開き、OK で閉じたら True.
-        Friend Function Open(f As Form, title As String, body As Control) As Boolean
-            Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
-            Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}
-            Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-            bar.Controls.AddRange({cancel, ok})
-            f.Controls.AddRange({body, bar})
-            f.Text = title
-            f.AcceptButton = ok
-            f.CancelButton = cancel
-            f.StartPosition = FormStartPosition.CenterScreen
-            Return f.ShowDialog() = DialogResult.OK
-        End Function
-    End Module
+Friend Module FormParts
+    ' 本体と OK・キャンセルを並べてモーダルで開き、OK で閉じたら True.
+    Friend Function Open(f As Form, title As String, body As Control) As Boolean
+        Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+        Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}
+        Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+        bar.Controls.AddRange({cancel, ok})
+        f.Controls.AddRange({body, bar})
+        f.Text = title
+        f.AcceptButton = ok
+        f.CancelButton = cancel
+        f.StartPosition = FormStartPosition.CenterScreen
+        Return f.ShowDialog() = DialogResult.OK
+    End Function
+End Module
 #End Region
 
 End Namespace

@@ -38,23 +38,17 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property Errors() As DAO.Errors
-        Get
-            Return m_Engine.Errors
-        End Get
-    End Property
+    Public Function Errors() As DAO.Errors
+        Return m_Engine.Errors
+    End Function
 
-    Public ReadOnly Property Errors_Count() As Short
-        Get
-            Return m_Engine.Errors.Count
-        End Get
-    End Property
+    Public Function Errors_Count() As Short
+        Return m_Engine.Errors.Count
+    End Function
 
-    Public ReadOnly Property Errors_Number() As Integer
-        Get
-            Return If(m_Engine.Errors.Count = 0, 0, m_Engine.Errors(0).Number)
-        End Get
-    End Property
+    Public Function Errors_Number() As Integer
+        Return If(m_Engine.Errors.Count = 0, 0, m_Engine.Errors(0).Number)
+    End Function
 
     Public Function CreateWorkspace(intWorkspace As Integer, strWorkspace As String, strUserName As String, strPassword As String, objUseType As Object) As Boolean
         m_Workspaces(intWorkspace) = m_Engine.CreateWorkspace(strWorkspace)
@@ -87,11 +81,9 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property Workspace_Databases(intWorkspace As Integer) As DAO.Databases
-        Get
-            Return Handle(m_Workspaces, intWorkspace).Databases
-        End Get
-    End Property
+    Public Function Workspace_Databases(intWorkspace As Integer) As DAO.Databases
+        Return Handle(m_Workspaces, intWorkspace).Databases
+    End Function
 
     Public Function CreateDatabase(intDatabase As Integer, intWorkspace As Integer, strDatabase As String, strConnect As String, objOption As Object) As Boolean
         m_Databases(intDatabase) = Handle(m_Workspaces, intWorkspace).CreateDatabase(strDatabase)
@@ -112,35 +104,25 @@ Public Class DAOAccess
         Db(intDatabase).Execute(strQuery)
     End Sub
 
-    Public ReadOnly Property Database_Name(intDatabase As Integer) As String
-        Get
-            Return Db(intDatabase).Name
-        End Get
-    End Property
+    Public Function Database_Name(intDatabase As Integer) As String
+        Return Db(intDatabase).Name
+    End Function
 
-    Public ReadOnly Property Database_Recordsets(intDatabase As Integer) As DAO.Recordsets
-        Get
-            Return Db(intDatabase).Recordsets
-        End Get
-    End Property
+    Public Function Database_Recordsets(intDatabase As Integer) As DAO.Recordsets
+        Return Db(intDatabase).Recordsets
+    End Function
 
-    Public ReadOnly Property Database_TableDefs(intDatabase As Integer) As DAO.TableDefs
-        Get
-            Return Db(intDatabase).TableDefs
-        End Get
-    End Property
+    Public Function Database_TableDefs(intDatabase As Integer) As DAO.TableDefs
+        Return Db(intDatabase).TableDefs
+    End Function
 
-    Public ReadOnly Property Database_QueryDefs(intDatabase As Integer) As DAO.QueryDefs
-        Get
-            Return Db(intDatabase).QueryDefs
-        End Get
-    End Property
+    Public Function Database_QueryDefs(intDatabase As Integer) As DAO.QueryDefs
+        Return Db(intDatabase).QueryDefs
+    End Function
 
-    Public ReadOnly Property Database_Containers(intDatabase As Integer) As DAO.Containers
-        Get
-            Return Db(intDatabase).Containers
-        End Get
-    End Property
+    Public Function Database_Containers(intDatabase As Integer) As DAO.Containers
+        Return Db(intDatabase).Containers
+    End Function
 
     Public Function CreateTableDef_CopyFrom(intDataBase As Integer, strTable As String, intFromDataBase As Integer, strFromTable As String) As Boolean
         Dim table = Db(intDataBase).CreateTableDef(strTable)
@@ -172,11 +154,9 @@ Public Class DAOAccess
         Db(intDataBase).TableDefs.Refresh()
     End Sub
 
-    Public ReadOnly Property TableDefs_TableDef(intDatabase As Integer, strTable As String) As DAO.TableDef
-        Get
-            Return Td(intDatabase, strTable)
-        End Get
-    End Property
+    Public Function TableDefs_TableDef(intDatabase As Integer, strTable As String) As DAO.TableDef
+        Return Td(intDatabase, strTable)
+    End Function
 
     Public Property TableDefs_Name(intDatabase As Integer, strTable As String) As String
         Get
@@ -187,11 +167,9 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Indexes(intDatabase As Integer, strTable As String) As DAO.Indexes
-        Get
-            Return Td(intDatabase, strTable).Indexes
-        End Get
-    End Property
+    Public Function TableDefs_Indexes(intDatabase As Integer, strTable As String) As DAO.Indexes
+        Return Td(intDatabase, strTable).Indexes
+    End Function
 
     Public Function CreateIndex(strIndex As String) As DAO.Index
         m_Index = m_TableDef.CreateIndex(strIndex)
@@ -276,11 +254,9 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Fields(intDatabase As Integer, strTable As String) As DAO.Fields
-        Get
-            Return Td(intDatabase, strTable).Fields
-        End Get
-    End Property
+    Public Function TableDefs_Fields(intDatabase As Integer, strTable As String) As DAO.Fields
+        Return Td(intDatabase, strTable).Fields
+    End Function
 
     Public Function CreateField(strField As String, objType As Object, objSize As Object) As DAO.Field
         m_Field = m_TableDef.CreateField(strField, objType, objSize)
@@ -322,11 +298,9 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Fields_Type(intDatabase As Integer, strTable As String, strField As String) As Short
-        Get
-            Return Fld(intDatabase, strTable, strField).Type
-        End Get
-    End Property
+    Public Function TableDefs_Fields_Type(intDatabase As Integer, strTable As String, strField As String) As Short
+        Return Fld(intDatabase, strTable, strField).Type
+    End Function
 
     Public Property TableDefs_Fields_AllowZeroLength(intDatabase As Integer, strTable As String, strField As String) As Boolean
         Get
@@ -346,17 +320,13 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property TableDefs_Fields_DefaultValue(intDatabase As Integer, strTable As String, strField As String) As Object
-        Get
-            Return Fld(intDatabase, strTable, strField).DefaultValue
-        End Get
-    End Property
+    Public Function TableDefs_Fields_DefaultValue(intDatabase As Integer, strTable As String, strField As String) As Object
+        Return Fld(intDatabase, strTable, strField).DefaultValue
+    End Function
 
-    Public ReadOnly Property TableDefs_Properties(intDatabase As Integer, strTable As String) As DAO.Properties
-        Get
-            Return Td(intDatabase, strTable).Properties
-        End Get
-    End Property
+    Public Function TableDefs_Properties(intDatabase As Integer, strTable As String) As DAO.Properties
+        Return Td(intDatabase, strTable).Properties
+    End Function
 
     Public Function TableDefs_Property_GetValue(intDatabase As Integer, strTable As String, strProperty As String) As Object
         Return Td(intDatabase, strTable).Properties(strProperty).Value
@@ -389,14 +359,12 @@ Public Class DAOAccess
         Db(intDataBase).QueryDefs.Delete(strQuery)
     End Sub
 
-    Public ReadOnly Property QueryDefs_RecordCount(intDatabase As Integer, strQuery As String) As Integer
-        Get
-            Dim records = Db(intDatabase).OpenRecordset(Db(intDatabase).QueryDefs(strQuery).Name)
-            If Not records.EOF Then records.MoveLast()
-            QueryDefs_RecordCount = records.RecordCount
-            records.Close()
-        End Get
-    End Property
+    Public Function QueryDefs_RecordCount(intDatabase As Integer, strQuery As String) As Integer
+        Dim records = Db(intDatabase).OpenRecordset(Db(intDatabase).QueryDefs(strQuery).Name)
+        If Not records.EOF Then records.MoveLast()
+        QueryDefs_RecordCount = records.RecordCount
+        records.Close()
+    End Function
 
     Public Function OpenRecordset(intRecordset As Integer, intDatabase As Integer, strRecordset As String, objType As Object, objOptions As Object, objLockEdit As Object) As Boolean
         m_Recordsets(intRecordset) = Db(intDatabase).OpenRecordset(strRecordset, objType)
@@ -408,17 +376,13 @@ Public Class DAOAccess
         m_Recordsets.Remove(intRecordset)
     End Sub
 
-    Public ReadOnly Property Recordset_Type(intRecordset As Integer) As Short
-        Get
-            Return Rs(intRecordset).Type
-        End Get
-    End Property
+    Public Function Recordset_Type(intRecordset As Integer) As Short
+        Return Rs(intRecordset).Type
+    End Function
 
-    Public ReadOnly Property Recordset_Name(intRecordset As Integer) As String
-        Get
-            Return Rs(intRecordset).Name
-        End Get
-    End Property
+    Public Function Recordset_Name(intRecordset As Integer) As String
+        Return Rs(intRecordset).Name
+    End Function
 
     Public Property Recordset_Index(intRecordset As Integer) As String
         Get
@@ -429,35 +393,25 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_NoMatch(intRecordset As Integer) As Boolean
-        Get
-            Return Rs(intRecordset).NoMatch
-        End Get
-    End Property
+    Public Function Recordset_NoMatch(intRecordset As Integer) As Boolean
+        Return Rs(intRecordset).NoMatch
+    End Function
 
-    Public ReadOnly Property Recordset_BOF(intRecordset As Integer) As Boolean
-        Get
-            Return Rs(intRecordset).BOF
-        End Get
-    End Property
+    Public Function Recordset_BOF(intRecordset As Integer) As Boolean
+        Return Rs(intRecordset).BOF
+    End Function
 
-    Public ReadOnly Property Recordset_EOF(intRecordset As Integer) As Boolean
-        Get
-            Return Rs(intRecordset).EOF
-        End Get
-    End Property
+    Public Function Recordset_EOF(intRecordset As Integer) As Boolean
+        Return Rs(intRecordset).EOF
+    End Function
 
-    Public ReadOnly Property Recordset_LastModified(intRecordset As Integer) As System.Array
-        Get
-            Return Rs(intRecordset).LastModified
-        End Get
-    End Property
+    Public Function Recordset_LastModified(intRecordset As Integer) As System.Array
+        Return Rs(intRecordset).LastModified
+    End Function
 
-    Public ReadOnly Property Recordset_RecordCount(intRecordset As Integer) As Integer
-        Get
-            Return Rs(intRecordset).RecordCount
-        End Get
-    End Property
+    Public Function Recordset_RecordCount(intRecordset As Integer) As Integer
+        Return Rs(intRecordset).RecordCount
+    End Function
 
     Public Property Recordset_Bookmark(intRecordset As Integer) As System.Array
         Get
@@ -468,23 +422,17 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_Updatable(intRecordset As Integer) As Boolean
-        Get
-            Return Rs(intRecordset).Updatable
-        End Get
-    End Property
+    Public Function Recordset_Updatable(intRecordset As Integer) As Boolean
+        Return Rs(intRecordset).Updatable
+    End Function
 
-    Public ReadOnly Property Recordset_Fields(intRecordset As Integer) As DAO.Fields
-        Get
-            Return Rs(intRecordset).Fields
-        End Get
-    End Property
+    Public Function Recordset_Fields(intRecordset As Integer) As DAO.Fields
+        Return Rs(intRecordset).Fields
+    End Function
 
-    Public ReadOnly Property Recordset_Fields_FieldSize(intRecordset As Integer, strField As String) As Integer
-        Get
-            Return Rs(intRecordset).Fields(strField).FieldSize
-        End Get
-    End Property
+    Public Function Recordset_Fields_FieldSize(intRecordset As Integer, strField As String) As Integer
+        Return Rs(intRecordset).Fields(strField).FieldSize
+    End Function
 
     Public Property Recordset_Fields_Size(intRecordset As Integer, strField As String) As Integer
         Get
@@ -495,11 +443,9 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public ReadOnly Property Recordset_Fields_Type(intRecordset As Integer, strField As String) As Short
-        Get
-            Return Rs(intRecordset).Fields(strField).Type
-        End Get
-    End Property
+    Public Function Recordset_Fields_Type(intRecordset As Integer, strField As String) As Short
+        Return Rs(intRecordset).Fields(strField).Type
+    End Function
 
     Public Function Recordset_Field_GetValue(intRecordset As Integer, strField As String) As Object
         Return Rs(intRecordset).Fields(strField).Value
