@@ -11,7 +11,6 @@ Public Module Jet
     Friend ReadOnly TypeSizes() As Integer = {0, 1, 1, 2, 4, 8, 4, 8, 8, 0, 255, 0, 0}
     Friend Const NoRecord = "No current record.", NotSupported = "Operation is not supported for this type of object.", NoEdit = "Update or CancelUpdate without AddNew or Edit."
 
-    ' Fills DBEngine.Errors with the error, then throws it; a VB caller sees Number in Err.Number.
     Public Sub Fail(Number As Integer, Description As String)
         DBEngine.AllErrors.List.Clear()
         DBEngine.AllErrors.List.Add(New [Error] With {.Number = Number, .Description = Description})
@@ -77,7 +76,7 @@ Public Class [Property]
     Public Property Value As Object
 End Class
 
-' As in DAO, the engine's own OpenDatabase and CreateDatabase go to a default workspace: itself.
+' The engine's own OpenDatabase and CreateDatabase go to its default workspace: itself.
 Public Class DBEngine : Inherits Workspace
     Friend Shared ReadOnly AllErrors As New Errors
     Public Property SystemDB As String
@@ -200,7 +199,7 @@ Public Class Database
         Return New TableDef With {.Name = Name, .Attributes = Attributes, .SourceTableName = SourceTableName, .Connect = Connect}
     End Function
 
-    ' A named query is saved in the file as a view.
+    ' A saved query is a view.
     Public Function CreateQueryDef(Name As String, SQLText As String) As QueryDef
         If Name <> "" Then Run("CREATE VIEW " & Q(Name) & " AS " & SQLText)
         Return New QueryDef With {.Name = Name, .SQL = SQLText}
@@ -250,7 +249,7 @@ Public Class TableDefs : Inherits DAOCollection(Of TableDef)
         List.Remove(td)
     End Sub
 
-    ' Reads the list of tables again from the file; a table that is still there keeps its TableDef.
+    ' A table that is still in the file keeps its TableDef.
     Public Sub Refresh()
         Dim old = List.ToArray()
         List.Clear()
@@ -299,12 +298,11 @@ Public Class TableDef
     Public Sub New()
     End Sub
 
-    ' A table of the file, with its columns and indexes.
     Friend Sub New(db As Database, name As String)
         Database = db
         m_Name = name
         For Each r In db.Query("SELECT name, type, ""notnull"", dflt_value FROM pragma_table_info(@p0)", m_Name).Data
-            Dim f As New Field(r(0), Nothing, Nothing)
+            Dim f As New Field(r(0))
             f.Declare(r(1))
             f.m_Required = r(2) <> 0
             f.DefaultValue = If(IsDBNull(r(3)), Nothing, r(3))
@@ -315,14 +313,13 @@ Public Class TableDef
             Dim sqlName As String = r(0)
             Dim idx As New Index With {.Name = Mid(sqlName, InStr(sqlName, ".") + 1), .SqlName = sqlName, .Unique = r(1) <> 0}
             For Each c In db.Query("SELECT name FROM pragma_index_info(@p0) ORDER BY seqno", sqlName).Data
-                idx.Fields.List.Add(New Field(c(0), Nothing, Nothing))
+                idx.Fields.List.Add(New Field(c(0)))
             Next
             Indexes.List.Add(idx)
         Next
     End Sub
 
-    ' SQLite can't change a column's constraints: the table is made again with the fields as they
-    ' stand now, its rows copied over and its indexes made again.
+    ' SQLite can't change a column's constraints: the table is made again with its rows and indexes.
     Friend Sub Rebuild()
         Dim t = Q(m_Name), copy = Q(m_Name & "~")
         Database.Run("SAVEPOINT rebuild")
@@ -367,13 +364,12 @@ Public Class Field
     Public Property DefaultValue As Object
     Public ReadOnly Property Type As Short
 
-    Friend Sub New(name As String, type As Object, size As Object)
+    Friend Sub New(name As String, Optional type As Object = Nothing, Optional size As Object = Nothing)
         m_Name = name
         _Type = If(type, 0)
         m_Size = If(size, TypeSizes(_Type))
     End Sub
 
-    ' Type and Size from a column's declared type, e.g. TEXT(50).
     Friend Sub [Declare](decl As String)
         Dim p = decl.IndexOf("(")
         _Type = Math.Max(0, Array.IndexOf(TypeNames, If(p < 0, decl, decl.Substring(0, p)).Trim().ToUpper()))
@@ -485,8 +481,7 @@ Public Class QueryDef
     Public Property SQL As String
 End Class
 
-' The rows are read when the recordset opens (and again when Index is set). Each row is an array
-' whose element 0 is the row's id (its rowid for a table, else its place), then the fields.
+' The rows are read at open and when Index is set; a row's element 0 is its rowid (SQL: its place).
 Public Class Recordset
     Private ReadOnly m_Database As Database
     Private ReadOnly m_Table As String
@@ -515,7 +510,7 @@ Public Class Recordset
         Dim skip = If(isTable, 1, 0)
         Fields.List.Clear()
         For i = skip To r.Names.Count - 1
-            Dim f As New Field(r.Names(i), Nothing, Nothing) With {.Recordset = Me, .Ordinal = i - skip + 1}
+            Dim f As New Field(r.Names(i)) With {.Recordset = Me, .Ordinal = i - skip + 1}
             f.Declare(r.Types(i))
             Fields.List.Add(f)
         Next
@@ -549,7 +544,7 @@ Public Class Recordset
         Return Not m_Deleted AndAlso m_Position >= m_Rows.Count
     End Function
 
-    ' A table-type recordset knows all its records; a dynaset or snapshot those visited so far.
+    ' A dynaset or snapshot counts the records visited so far.
     Public Function RecordCount() As Integer
         Return If(Type = 1, m_Rows.Count, m_Seen)
     End Function
@@ -591,7 +586,6 @@ Public Class Recordset
         Return BitConverter.GetBytes(CLng(m_LastModified))
     End Function
 
-    ' The index of a table-type recordset: its records then come in that index's order.
     Public Property Index() As String
         Get
             Return m_Index
@@ -604,7 +598,7 @@ Public Class Recordset
         End Set
     End Property
 
-    ' SQLite finds the first record (for "<" and "<=" the last) whose index fields compare so with the keys.
+    ' The first record (for "<", "<=" the last) in the index's order whose keys compare so.
     Public Sub Seek(Comparison As String, ParamArray Keys() As Object)
         If Type <> 1 OrElse m_Index Is Nothing Then Fail(3251, NotSupported)
         Dim given = Keys.TakeWhile(Function(k) k IsNot Nothing).ToArray()
@@ -614,7 +608,7 @@ Public Class Recordset
         Found(If(hit.Count = 0, -1, m_Rows.FindIndex(Function(r) r(0) = hit(0)(0))))
     End Sub
 
-    ' The criteria (Jet's WHERE syntax) are tried by SQLite on each row, its values as parameters.
+    ' SQLite tries the criteria on each row, its values as parameters.
     Public Sub FindFirst(Criteria As String)
         Dim sql = "SELECT 1 FROM (SELECT " & String.Join(", ", Fields.List.Select(Function(f, i) "@p" & i & " AS " & Q(f.Name))) & ") WHERE " & Criteria
         Found(m_Rows.FindIndex(Function(r) m_Database.Query(sql, r.Skip(1).ToArray()).Data.Count > 0))
@@ -639,7 +633,7 @@ Public Class Recordset
         m_Adding = adding
     End Sub
 
-    ' Writes the fields that hold a value (after AddNew, those set); the values go as parameters.
+    ' Writes the fields that hold a value (after AddNew, those set).
     Public Sub Update()
         If m_Buffer Is Nothing Then Fail(3020, NoEdit)
         Dim cols = Enumerable.Range(1, Fields.Count).Where(Function(c) m_Buffer(c) IsNot Nothing).ToList()

@@ -17,10 +17,6 @@ Public Class Dictionary
         End Set
     End Property
 
-    Public Function Exists(Key As Object) As Boolean
-        Return m_Items.Contains(Key)
-    End Function
-
     Public ReadOnly Property Count() As Integer
         Get
             Return m_Items.Count

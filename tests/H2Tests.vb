@@ -81,7 +81,8 @@ Public Class H2Tests
             Assert.Equal(CDec(v(3)), d("Result"))
         Next
         Dim bad = Prm("Value", "abc")
-        Assert.False(kh.Calc_HasuuSyori(bad) Or bad.Exists("Result"))
+        Assert.False(kh.Calc_HasuuSyori(bad))
+        Assert.Null(bad("Result"))
     End Sub
 
     <Fact> Public Sub SelectionsReturnChosenKeysOrTheirCancelValue()

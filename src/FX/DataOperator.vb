@@ -1,9 +1,6 @@
 Namespace Global.FX
 Public Class DataOperator
-    ''' <summary>
-    ''' T400 → XML: loads xmlD with the lines of sdicPrm("ID") in <sdicPrm("AppPath")>/T400.mdb, in
-    ''' page and line order. True when the id has lines.
-    ''' </summary>
+    ' T400 → XML, lines in page and line order. True when the id has lines.
     Public Function DataGetVB6(xmlD As MSXML2.DOMDocument, sdicPrm As Scripting.Dictionary) As Boolean
         Dim id As String = sdicPrm("ID")
         Dim db = New DAO.DBEngine().OpenDatabase(Path.Combine(sdicPrm("AppPath"), "T400.mdb"), False, True)
@@ -36,10 +33,7 @@ Public Class DataOperator_GI
         Return EncryptFile(xmldoc, outputfileName, ".tom", TOMPassphrase)
     End Function
 
-    ''' <summary>
-    ''' Writes the document's XML text encrypted with AES (key: SHA-256 of the format's passphrase),
-    ''' the random IV first. An empty outputfileName gets a new name in the temp folder.
-    ''' </summary>
+    ' The XML text, AES-encrypted (key: SHA-256 of the format's passphrase), after the IV.
     Private Shared Function EncryptFile(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String, extension As String, passphrase As String) As Boolean
         If outputfileName = "" Then outputfileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
         Dim text = System.Text.Encoding.UTF8.GetBytes(xmldoc.OuterXml)

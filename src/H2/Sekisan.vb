@@ -47,7 +47,6 @@ Public Class VB6_Innsatu
         End Using
     End Function
 
-    ' 金入りビュー (読み取り専用). OK で閉じたら True.
     Public Function Show_KiniriView(ByRef sdicPrm As Scripting.Dictionary) As Boolean
         Return PrmForm.Run("金入りビュー", sdicPrm, True)
     End Function

@@ -1,7 +1,5 @@
 Namespace Global.SK.GI.readPDF
-''' <summary>
-''' PDF → T400: every text line of <AppPath>/<id>.pdf becomes one row of table T400 in <AppPath>/T400.mdb.
-''' </summary>
+' PDF → T400: each text line of <AppPath>/<id>.pdf is a row of table T400 in <AppPath>/T400.mdb.
 Public Class MDB_T400
     Private m_AppPath As String, m_ID As String
 
@@ -30,9 +28,6 @@ Public Class MDB_T400
         Return True
     End Function
 
-    ''' <summary>
-    ''' Deletes the rows of the id that this object imported last.
-    ''' </summary>
     Public Function UserT400Delete() As Boolean
         If m_ID Is Nothing Then Return False
         Dim db = OpenT400(m_AppPath)
