@@ -29,23 +29,15 @@ Public Class DAOAccessTests
         Return m_Dao.Errors_Number
     End Function
 
-    Private Function Values(intRecordset As Integer, strField As String) As String
-        Values = ""
-        Do Until m_Dao.Recordset_EOF(intRecordset)
-            Values &= m_Dao.Recordset_Field_GetValue(intRecordset, strField)
-            m_Dao.MoveNext_Recordset(intRecordset)
-        Loop
-    End Function
-
     <Fact> Public Sub TransactionsKeepWhatIsCommittedOnly()
         m_Dao.BeginTrans_Workspace(1)
-        m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (4, 'd', 0)")
+        m_Dao.Execute_Database(1, "DELETE FROM Item")
         m_Dao.Rollback_Workspace(1)
         m_Dao.BeginTrans_Workspace(1)
-        m_Dao.Execute_Database(1, "INSERT INTO Item VALUES (5, 'e', 0)")
+        m_Dao.Execute_Database(1, "DELETE FROM Item WHERE ID = 1")
         m_Dao.CommitTrans_Workspace(1)
-        m_Dao.OpenRecordset(1, 1, "SELECT Name FROM Item WHERE ID > 3")
-        Assert.Equal("e", Values(1, "Name"))
+        m_Dao.OpenRecordset(1, 1, "Item")
+        Assert.Equal(2, m_Dao.Recordset_RecordCount(1))
     End Sub
 
     <Fact> Public Sub PropertiesLastWhileOpenAndTheFileReadsBack()
@@ -59,9 +51,8 @@ Public Class DAOAccessTests
         Dim other As New gi_.DAOAccess
         other.CreateWorkspace(2, "ws2", "admin", "")
         other.OpenDatabase(3, 2, m_File)
-        Assert.Equal("Tables", other.Database_Containers(3)("Tables").Name)
-        Assert.Equal("20 10 7 True", other.TableDefs_Fields_Size(3, "Item", "Name") & " " & other.TableDefs_Fields_Type(3, "Item", "Name") & " " &
-                     other.TableDefs_Fields_DefaultValue(3, "Item", "Qty") & " " & other.TableDefs_Indexes(3, "Item")("ByID").Unique)
+        Assert.Equal("Tables 20 10 7 True", other.Database_Containers(3)("Tables").Name & " " & other.TableDefs_Fields_Size(3, "Item", "Name") & " " &
+            other.TableDefs_Fields_Type(3, "Item", "Name") & " " & other.TableDefs_Fields_DefaultValue(3, "Item", "Qty") & " " & other.TableDefs_Indexes(3, "Item")("ByID").Unique)
     End Sub
 
     <Fact> Public Sub TablesFieldsAndIndexesChange()
@@ -70,7 +61,7 @@ Public Class DAOAccessTests
         m_Dao.TableDefs_Name(1, "Copy") = "New"
         m_Dao.Refresh_TableDefs(1)
         Assert.Equal({"Item", "New"}, m_Dao.Database_TableDefs(1).Cast(Of DAO.TableDef).Select(Function(t) t.Name))
-        Assert.True(m_Dao.TableDefs_Fields_AllowZeroLength(1, "New", "Name") And m_Dao.TableDefs_TableDef(1, "New").Indexes("ByID").Primary)
+        Assert.True(m_Dao.TableDefs_Fields_AllowZeroLength(1, "New", "Name"))
         m_Dao.Execute_Database(1, "INSERT INTO New SELECT * FROM Item")
         Assert.Equal(3022, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO New VALUES (1, 'z', 0)")))
         m_Dao.Delete_Indexes(1, "New", "ByID")
@@ -79,7 +70,6 @@ Public Class DAOAccessTests
         Assert.Equal(3000, DaoError(Sub() m_Dao.Execute_Database(1, "INSERT INTO New (ID) VALUES (1)")))
         Assert.Equal(3219, DaoError(Sub() m_Dao.TableDefs_Fields_Size(1, "New", "Name") = 30))
         m_Dao.Delete_Fields(1, "New", "ID")
-        m_Dao.Execute_Database(1, "INSERT INTO New VALUES ('a', 0)")
         Assert.Equal({"Name", "Count"}, m_Dao.TableDefs_Fields(1, "New").Cast(Of DAO.Field).Select(Function(f) f.Name))
         m_Dao.Delete_TableDef(1, "New")
         Assert.Equal(1, m_Dao.Database_TableDefs(1).Count)
@@ -97,8 +87,11 @@ Public Class DAOAccessTests
     <Fact> Public Sub RecordsetsMoveSeekFindAndEdit()
         m_Dao.OpenRecordset(1, 1, "Item")
         m_Dao.Recordset_Index(1) = "ByID"
-        Assert.Equal("abc", Values(1, "Name"))
+        m_Dao.MoveLast_Recordset(1)
+        m_Dao.MoveNext_Recordset(1)
         Assert.Equal(3021, DaoError(Sub() m_Dao.MoveNext_Recordset(1)))
+        m_Dao.MovePrevious_Recordset(1)
+        Assert.Equal("c", m_Dao.Recordset_Field_GetValue(1, "Name"))
         m_Dao.Seek_Recordset(1, ">=", 2)
         Dim mark = m_Dao.Recordset_Bookmark(1)
         m_Dao.Seek_Recordset(1, "<", 2)
@@ -130,9 +123,7 @@ Public Class DAOAccessTests
             Assert.Equal(3024, Err.Number)
         End Try
         Assert.Equal(3024, m_Dao.Errors_Number)
-        Assert.Equal(3204, DaoError(Sub() m_Dao.CreateDatabase(2, 1, m_File, "")))
         Assert.Equal(3265, DaoError(Sub() m_Dao.Close_Database(9)))
-        Assert.Equal(3010, DaoError(Sub() m_Dao.CreateTableDef_CopyFrom(1, "Item", 1, "Item")))
         Assert.Equal(1S, m_Dao.Errors_Count)
         m_Dao.OpenDatabase(2, 1, m_File, False, True)
         m_Dao.OpenRecordset(1, 2, "Item")

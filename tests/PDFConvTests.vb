@@ -12,6 +12,8 @@ Public Class PDFConvTests
     End Function
 
     <Fact> Public Sub PdfIsImportedReadBackAndDeleted()
+        Assert.False(m_Import.UserT400Delete())
+        Assert.False(m_Import.UserT400Import(m_Dir, "A1"))
         For Each id In {"A1", "B2"}
             Dim pdf As New UglyToad.PdfPig.Writer.PdfDocumentBuilder()
             Dim font = pdf.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica)
@@ -29,12 +31,6 @@ Public Class PDFConvTests
         Assert.True(m_Import.UserT400Delete())
         Assert.Equal("<T400 ID=""A1"" />", Read(New FX_.FX_DataOperator_G2, "A1"))
         Assert.Equal("<T400 ID=""B2"">" & lines, Read(New FX_.FX_DataOperator_G2, "B2"))
-    End Sub
-
-    <Fact> Public Sub NothingToImportOrDeleteGivesFalse()
-        Assert.False(m_Import.UserT400Delete())
-        Assert.False(m_Import.UserT400Import(m_Dir, "none"))
-        Assert.False(m_Import.UserT400Delete())
     End Sub
 
     <Fact> Public Sub EachFormatIsEncryptedWithItsOwnKey()

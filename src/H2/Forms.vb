@@ -1,13 +1,13 @@
 Namespace Global.H2
 
 #Region "パラメータ画面"
-'○ 全てのパラメータ画面を賄う共通フォーム (項目名と値の一覧).
+'○ 全パラメータ画面の共通フォーム.
 Public Class PrmForm
     Inherits Form
     Private ReadOnly m_Grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False,
         .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
 
-    ' 開いて、OK なら表示中の値を sdicPrm に戻す. view は読み取り専用で何も戻さない.
+    ' OK なら値を sdicPrm に戻す. view は読み取り専用.
     Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, Optional view As Boolean = False) As Boolean
         Using f As New PrmForm
             With f.m_Grid
@@ -33,12 +33,12 @@ End Class
 #End Region
 
 #Region "一覧選択画面"
-'○ 選択画面の共通フォーム: 行ごとにキー (数値) と名称.
+'○ 選択画面の共通フォーム.
 Public Class ListForm
     Inherits Form
     Private ReadOnly m_List As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HideSelection = False}
 
-    ' 選んだ行のキーを一覧の順に返す. キャンセルは空の配列.
+    ' 選んだ行のキー. キャンセルは空.
     Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, multi As Boolean) As Integer()
         Using f As New ListForm
             With f.m_List
@@ -58,7 +58,7 @@ End Class
 
 #Region "共通部品"
 Friend Module FormParts
-    ' 本体と OK・キャンセルを並べてモーダルで開き、OK で閉じたら True.
+    ' モーダルで開き、OK なら True.
     Friend Function Open(f As Form, title As String, body As Control) As Boolean
         Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
         Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}

@@ -6,7 +6,7 @@ Public Class VB6_Kihon
         Return PrmForm.Run("基本", sdicPrm)
     End Function
 
-    'PDF印刷用PDFパス取得画面: PDF ごとにパスを値とする.
+    'PDF印刷用PDFパス取得画面.
     Public Function Show_PDFFilePaths(ByRef sdicPrm As Scripting.Dictionary) As Boolean
         Return PrmForm.Run("PDFパス", sdicPrm)
     End Function
@@ -24,7 +24,7 @@ End Class
 
 #Region "印刷"
 Public Class VB6_Innsatu
-    ' 印刷ダイアログで選んだプリンタに「名前: 値」を一行ずつ印刷する. キャンセルは何も印刷しない.
+    ' 選んだプリンタに「名前: 値」を一行ずつ印刷する.
     Public Function Show_Innsatu(ByRef sdicPrm As Scripting.Dictionary) As Boolean
         Using dlg As New PrintDialog With {.UseEXDialog = True}, doc As New System.Drawing.Printing.PrintDocument
             dlg.Document = doc
