@@ -1,7 +1,7 @@
-' What a VB6 caller does: create a bridge class, fill a Scripting.Dictionary, call a job, read the answer.
+' A VB6 caller's steps: create a bridge class, fill a Scripting.Dictionary, call a job.
 Module Example
     Sub Main()
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim folder = Directory.CreateDirectory(Path.GetTempFileName() & ".d").FullName, prm As New Scripting.Dictionary
         Dim dao = CreateObject("SkInterface_GI_1_1_21.gi_.DAOAccess")
         dao.CreateWorkspace(1, "Example", "admin", "")
         dao.CreateDatabase(1, 1, Path.Combine(folder, "Example.mdb"), "")
@@ -10,12 +10,11 @@ Module Example
         dao.OpenRecordset(1, 1, "Item")
         Console.WriteLine("DAOAccess: " & dao.Recordset_Field_GetValue(1, "Code") & " " & dao.Recordset_Field_GetValue(1, "Price"))
 
-        ' PDF -> T400 -> XML -> .ksdx
         Dim pdf As New Writer.PdfDocumentBuilder()
         pdf.AddPage(Content.PageSize.A4).AddText("Estimate 0001", 12, New Core.PdfPoint(50, 700), pdf.AddStandard14Font(Fonts.Standard14Fonts.Standard14Font.Helvetica))
         File.WriteAllBytes(Path.Combine(folder, "0001.pdf"), pdf.Build())
         Console.WriteLine("UserT400Import: " & New PDFConv_.PDFConv_MDB_T400().UserT400Import(folder, "0001"))
-        Dim prm As New Scripting.Dictionary, xml As New MSXML2.DOMDocument, gi As New FX_.FX_DataOperator_GI, ksdx = ""
+        Dim xml As New MSXML2.DOMDocument, gi As New FX_.FX_DataOperator_GI, ksdx = ""
         prm.Add("AppPath", folder)
         prm.Add("ID", "0001")
         gi.DataGetVB6(xml, prm)
@@ -29,15 +28,12 @@ Module Example
         server.Stop()
 
         prm.Add("Value", "1234.5678")
-        prm.Add("HasuuKbn", 1)
         prm.Add("Keta", 2)
         Call New H2_.H2_Kihon().Calc_HasuuSyori(prm)
         Console.WriteLine("Calc_HasuuSyori: " & prm("Result"))
-        ' The screens wait for the user.
         Console.WriteLine("Show_Kihon: " & New H2_.H2_Sekisan().Show_Kihon(prm))
         Dim rows As New Scripting.Dictionary
         rows.Add(1, "代価 1")
-        rows.Add(2, "代価 2")
         Console.WriteLine("GetTankaTyosei: " & New H2_.H2_Sentaku().GetTankaTyosei(rows))
         Console.WriteLine("Renkei: " & New H2_.H2_Tankahyo().Renkei("新規", prm))
     End Sub

@@ -1,9 +1,7 @@
-' Stand-in for Microsoft DAO (the Jet engine's COM library), which can't be had here. It hands the
-' work on to SQLite through Mono.Data.Sqlite: a database is an SQLite file at the path given, and
-' DAO's field types are kept in each column's declared type (TEXT(50), INT, MEMO, ...).
-' What SQLite's schema can't hold (table properties, AllowZeroLength, an index's Primary, Required
-' and IgnoreNulls) is kept only while the Database object is open, on the TableDef objects that its
-' TableDefs hands out.
+' Stand-in for Microsoft DAO (Jet's COM library): SQLite files through Mono.Data.Sqlite, DAO's field
+' types kept in the columns' declared types (TEXT(50), INT, ...). What SQLite's schema can't hold (table
+' properties, AllowZeroLength, an index's Primary, Required, IgnoreNulls) lasts only while the Database
+' is open, on the TableDef objects that its TableDefs hands out.
 Namespace DAO
 
 Public Module Jet

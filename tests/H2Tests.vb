@@ -2,8 +2,7 @@ Public Class H2Tests
     Private ReadOnly sk As New H2_.H2_Sekisan, kh As New H2_.H2_Kihon, st As New H2_.H2_Sentaku
     Private seen As String
 
-    ' Answers the next screen from the test's thread: notes its title and rows ("title|key=value,..."),
-    ' lets fill change its grid or list, then presses OK or Cancel.
+    ' Answers the next screen: notes "title|key=value,...", lets fill change it, presses OK or Cancel.
     Private Sub Answer(ok As Boolean, Optional fill As Action(Of Object) = Nothing)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick,
@@ -11,8 +10,10 @@ Public Class H2Tests
                 If Application.OpenForms.Count = 0 Then Return
                 t.Stop()
                 Dim f = Application.OpenForms(Application.OpenForms.Count - 1), body As Object = f.Controls(0)
-                seen = f.Text & "|" & String.Join(",", f.Controls.OfType(Of ListView).SelectMany(Function(l) l.Items.Cast(Of ListViewItem).Select(Function(i) $"{i.Text}={i.SubItems(1).Text}")).Concat(
-                    f.Controls.OfType(Of DataGridView).SelectMany(Function(g) g.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(0).Value}={r.Cells(1).Value}"))))
+                seen = f.Text & "|"
+                For Each row In If(TryCast(body, ListView)?.Items, If(TryCast(body, DataGridView)?.Rows, New Object() {}))
+                    seen &= If(TypeOf row Is ListViewItem, row.Text & "=" & row.SubItems(1).Text, row.Cells(0).Value & "=" & row.Cells(1).Value) & ","
+                Next
                 fill?.Invoke(body)
                 If ok Then f.AcceptButton.PerformClick() Else f.CancelButton.PerformClick()
             End Sub
@@ -34,12 +35,12 @@ Public Class H2Tests
         Dim view = Prm("A", "1")
         Answer(True, Sub(g) g.Rows(0).Cells(1).Value = "2")
         Assert.True(sk.Show_KiniriView(view))
-        Assert.Equal("金入りビュー|A=1 1", seen & " " & view("A"))
+        Assert.Equal("金入りビュー|A=1, 1", seen & " " & view("A"))
         For Each s In screens
             Dim d = Prm("A", "1", "B", 2)
             Answer(True, Sub(g) g.Rows(1).Cells(1).Value = "3")
             Assert.True(s.Value(d))
-            Assert.Equal(s.Key & "|A=1,B=2 1,3", seen & " " & d("A") & "," & d("B"))
+            Assert.Equal(s.Key & "|A=1,B=2, 1,3", seen & " " & d("A") & "," & d("B"))
             Answer(False, Sub(g) g.Rows(0).Cells(1).Value = "2")
             Assert.False(s.Value(d))
             Assert.Equal("1", d("A"))
@@ -92,7 +93,7 @@ Public Class H2Tests
                          l.Items(0).Selected = True
                      End Sub)
         Assert.Equal({10, 30}, st.GetItiranhyoLinkMeisai(d))
-        Assert.Equal("明細選択|10=a,20=b,30=c", seen)
+        Assert.Equal("明細選択|10=a,20=b,30=c,", seen)
         Answer(False)
         Assert.Empty(st.GetItiranhyoLinkMeisai(d))
         Answer(True, Sub(l) l.Items(1).Selected = True)

@@ -1,21 +1,14 @@
 Public Class WebKenTests
-    Private ReadOnly wk As New H2Classes_.H2Classes_WebKen
-
-    <Fact> Public Sub TokenIsNeverFound()
-        Assert.False(wk.ePass1000Chk())
-        Assert.Equal("", wk.Get_ePass_SerialNumber() & wk.Get_ePass_HashKey())
-    End Sub
-
-    <Fact> Public Sub PriceLookupAnswersFromTheService()
-        Dim msg = "x", d = H2Tests.Prm(), server As New PriceService.WebKenServer
+    <Fact> Public Sub TokenIsNeverFoundAndPricesComeFromTheService()
+        Dim wk As New H2Classes_.H2Classes_WebKen, msg = "", d = H2Tests.Prm(), server As New PriceService.WebKenServer
+        Assert.Equal("False", wk.ePass1000Chk() & wk.Get_ePass_SerialNumber() & wk.Get_ePass_HashKey())
         Assert.False(wk.GetWebKenTankaData(d, msg))
         Assert.NotEqual("", msg)
         server.Start("http://127.0.0.1:18080/") ' App.config's WebKenUrl
         Try
             d.Add("資材コード", "A0101")
             Assert.True(wk.GetWebKenTankaData(d, msg))
-            Assert.Equal("A0101 異形棒鋼 SD295 D13 t 東京 2024-04 118000", String.Join(" ", d.Items()))
-            Assert.Equal("", msg)
+            Assert.Equal("A0101 異形棒鋼 SD295 D13 t 東京 2024-04 118000", String.Join(" ", d.Items()) & msg)
             d = H2Tests.Prm("規格", "SD295 D13", "地区", "大阪")
             Assert.True(wk.GetWebKenTankaData(d, msg))
             Assert.Equal("A0102 116000", d("資材コード") & " " & d("価格"))

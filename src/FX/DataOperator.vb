@@ -22,15 +22,13 @@ End Class
 
 Public Class DataOperator_GI
     Inherits DataOperator
-    Private Const KSDXPassphrase As String = "SkInterface_GI KSDX"
-    Private Const TOMPassphrase As String = "SkInterface_GI TOM"
 
     Public Function Encrypt_KSDXFileVB6(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
-        Return EncryptFile(xmldoc, outputfileName, ".ksdx", KSDXPassphrase)
+        Return EncryptFile(xmldoc, outputfileName, ".ksdx", "SkInterface_GI KSDX")
     End Function
 
     Public Function Encrypt_TOMFileVB6(xmldoc As MSXML2.DOMDocument, ByRef outputfileName As String) As Boolean
-        Return EncryptFile(xmldoc, outputfileName, ".tom", TOMPassphrase)
+        Return EncryptFile(xmldoc, outputfileName, ".tom", "SkInterface_GI TOM")
     End Function
 
     ' The XML text, AES-encrypted (key: SHA-256 of the format's passphrase), after the IV.

@@ -6,7 +6,7 @@ Public Class VB6_KikaiSetubi
         Return PrmForm.Run("端数処理", sdicPrm)
     End Function
 
-    ' Value を HasuuKbn (0 切り捨て, 1 四捨五入, 2 切り上げ) で小数 Keta 桁 (負は十、百の位) に丸め、Result に入れる.
+    ' Value を HasuuKbn (0 切り捨て, 1 四捨五入, 2 切り上げ) で小数 Keta 桁に丸める.
     Public Function Calc_HasuuSyori(ByRef sdicPrm As Scripting.Dictionary) As Boolean
         If Not IsNumeric(sdicPrm("Value")) Then Return False
         Dim v = CDec(sdicPrm("Value")), p = CDec(10 ^ CInt(sdicPrm("Keta"))), x = Math.Abs(v) * p

@@ -18,7 +18,7 @@ Public Class WebKensetuBukka
 #End Region
 
 #Region "GetWebKenTankaData"
-    ' 価格サービスの掲載内容を取得する: dicKey の全項目で問い合わせ、答えの「名前<TAB>値」を dicKey に入れる.
+    ' 価格サービスの掲載内容を取得し、答えの「名前<TAB>値」を dicKey に入れる.
     Public Function GetWebKenTankaData(ByRef dicKey As Scripting.Dictionary, ByRef ErrorMessage As String) As Boolean
         ErrorMessage = "検索キーが指定されていません。"
         If dicKey.Count = 0 Then Return False
