@@ -100,21 +100,15 @@ Public Class Workspace
     End Function
 
     Public Sub BeginTrans()
-        RunAll("BEGIN")
+        Databases.List.ForEach(Sub(db) db.Run("BEGIN"))
     End Sub
 
     Public Sub CommitTrans()
-        RunAll("COMMIT")
+        Databases.List.ForEach(Sub(db) db.Run("COMMIT"))
     End Sub
 
     Public Sub Rollback()
-        RunAll("ROLLBACK")
-    End Sub
-
-    Private Sub RunAll(sql As String)
-        For Each db In Databases.List
-            db.Run(sql)
-        Next
+        Databases.List.ForEach(Sub(db) db.Run("ROLLBACK"))
     End Sub
 
     Public Sub Close()

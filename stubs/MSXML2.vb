@@ -1,5 +1,4 @@
-' Stand-in for MSXML2.DOMDocument (Microsoft XML Core Services): .NET's XmlDocument does the work,
-' and VB's case-blind names let loadXML, documentElement, createElement, ... reach its members.
+' Stand-in for MSXML's DOMDocument: XmlDocument, whose members VB's case-blind names reach (loadXML, ...).
 Namespace MSXML2
 Public Class DOMDocument
     Inherits System.Xml.XmlDocument

@@ -1,5 +1,4 @@
-' Stand-in for the Microsoft Scripting Runtime's Scripting.Dictionary, the parameter bag that VB6
-' callers hand to the bridge. Keys() and Items() keep the order in which the keys were added.
+' Stand-in for the Scripting Runtime's Dictionary, the VB6 callers' parameter bag; Keys() in added order.
 Namespace Scripting
 Public Class Dictionary
     Private ReadOnly m_Items As System.Collections.IDictionary = New System.Collections.Specialized.OrderedDictionary()
@@ -26,12 +25,6 @@ Public Class Dictionary
     Public Function Keys() As Object()
         Dim a(m_Items.Count - 1) As Object
         m_Items.Keys.CopyTo(a, 0)
-        Return a
-    End Function
-
-    Public Function Items() As Object()
-        Dim a(m_Items.Count - 1) As Object
-        m_Items.Values.CopyTo(a, 0)
         Return a
     End Function
 End Class

@@ -34,7 +34,6 @@ Public Class WebKenServer
             text = String.Join(vbLf, cols.Select(Function(n, i) n & vbTab & row(i)))
         End If
         Dim b = System.Text.Encoding.UTF8.GetBytes(text)
-        c.Response.ContentType = "text/plain; charset=utf-8"
         c.Response.OutputStream.Write(b, 0, b.Length)
         c.Response.Close()
     End Sub

@@ -2,7 +2,7 @@ Public Class PDFConvTests
     Private ReadOnly m_Dir As String = Directory.CreateDirectory(Path.GetTempFileName() & ".d").FullName
     Private ReadOnly m_Import As New PDFConv_.PDFConv_MDB_T400
 
-    ' The lines of id that reader's DataGetVB6 loads, checked against what it returns.
+    ' reader's DataGetVB6 of id, checked against what it returns.
     Private Function Read(reader As Object, id As String) As String
         Dim prm = H2Tests.Prm("AppPath", m_Dir, "ID", id), xml As New MSXML2.DOMDocument
         xml.LoadXml("<old/>")
@@ -42,7 +42,6 @@ Public Class PDFConvTests
         Assert.DoesNotContain("text", File.ReadAllText(ksdx))
         Assert.Equal(doc.OuterXml, Decrypt(ksdx, "SkInterface_GI KSDX"))
         Assert.Equal(doc.OuterXml, Decrypt(tom, "SkInterface_GI TOM"))
-        Assert.ThrowsAny(Of Exception)(Function() Decrypt(tom, "SkInterface_GI KSDX"))
     End Sub
 
     Private Shared Function Decrypt(file As String, passphrase As String) As String

@@ -8,7 +8,7 @@ Public Class WebKenTests
         Try
             d.Add("資材コード", "A0101")
             Assert.True(wk.GetWebKenTankaData(d, msg))
-            Assert.Equal("A0101 異形棒鋼 SD295 D13 t 東京 2024-04 118000", String.Join(" ", d.Items()) & msg)
+            Assert.Equal("A0101 異形棒鋼 SD295 D13 t 東京 2024-04 118000", String.Join(" ", d.Keys().Select(Function(k) d(k))) & msg)
             d = H2Tests.Prm("規格", "SD295 D13", "地区", "大阪")
             Assert.True(wk.GetWebKenTankaData(d, msg))
             Assert.Equal("A0102 116000", d("資材コード") & " " & d("価格"))

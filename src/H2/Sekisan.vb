@@ -29,7 +29,7 @@ Public Class VB6_Innsatu
         Using dlg As New PrintDialog With {.UseEXDialog = True}, doc As New System.Drawing.Printing.PrintDocument
             dlg.Document = doc
             If dlg.ShowDialog() <> DialogResult.OK Then Return False
-            Dim items = sdicPrm.Items(), lines = sdicPrm.Keys().Select(Function(k, i) k & ": " & items(i)).ToList(), n = 0
+            Dim prm = sdicPrm, lines = prm.Keys().Select(Function(k) k & ": " & prm(k)).ToList(), n = 0
             AddHandler doc.PrintPage,
                 Sub(s, e)
                     ' ポイント単位で描く (余白は 1/100 インチ).

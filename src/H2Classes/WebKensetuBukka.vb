@@ -22,8 +22,8 @@ Public Class WebKensetuBukka
     Public Function GetWebKenTankaData(ByRef dicKey As Scripting.Dictionary, ByRef ErrorMessage As String) As Boolean
         ErrorMessage = "検索キーが指定されていません。"
         If dicKey.Count = 0 Then Return False
-        Dim values = dicKey.Items(), body As String
-        Dim url = System.Configuration.ConfigurationManager.AppSettings("WebKenUrl") & "?" & String.Join("&", dicKey.Keys().Select(Function(k, i) Uri.EscapeDataString(k) & "=" & Uri.EscapeDataString(values(i))))
+        Dim key = dicKey, body As String
+        Dim url = System.Configuration.ConfigurationManager.AppSettings("WebKenUrl") & "?" & String.Join("&", dicKey.Keys().Select(Function(k) Uri.EscapeDataString(k) & "=" & Uri.EscapeDataString(key(k))))
         Try
             body = New System.Net.WebClient With {.Encoding = System.Text.Encoding.UTF8}.DownloadString(url)
         Catch ex As System.Net.WebException

@@ -42,10 +42,10 @@ Public Class MDB_T400
         Dim db = If(File.Exists(mdb), engine.OpenDatabase(mdb), engine.CreateDatabase(mdb))
         If Not db.TableDefs.Cast(Of DAO.TableDef)().Any(Function(t) t.Name = "T400") Then
             Dim td = db.CreateTableDef("T400")
-            td.Fields.Append(td.CreateField("ID", 10, 50)) ' dbText
-            td.Fields.Append(td.CreateField("PageNo", 4)) ' dbLong
+            td.Fields.Append(td.CreateField("ID", 10, 50))
+            td.Fields.Append(td.CreateField("PageNo", 4))
             td.Fields.Append(td.CreateField("LineNo", 4))
-            td.Fields.Append(td.CreateField("LineText", 12)) ' dbMemo
+            td.Fields.Append(td.CreateField("LineText", 12))
             db.TableDefs.Append(td)
         End If
         Return db

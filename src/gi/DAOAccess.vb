@@ -1,6 +1,6 @@
 Namespace Global.gi
-' DAO for the bridge: workspaces, databases and recordsets are held under numbers that the caller
-' picks; the TableDef, Field, Index, index field and Property made last serve the calls with no handle.
+' Workspaces, databases, recordsets under the caller's numbers; the last made TableDef, Field, Index,
+' index field and Property serve the calls with no handle.
 Public Class DAOAccess
     Private ReadOnly m_Engine As New DAO.DBEngine
     Private ReadOnly m_Workspaces As New Dictionary(Of Integer, DAO.Workspace)
