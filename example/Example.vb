@@ -1,4 +1,4 @@
-' A VB6 caller's steps: create a bridge class, fill a Scripting.Dictionary, call a job.
+' As a VB6 caller: create a bridge class, fill a Scripting.Dictionary, call a job.
 Module Example
     Sub Main()
         Dim folder = Directory.CreateDirectory(Path.GetTempFileName() & ".d").FullName, prm As New Scripting.Dictionary

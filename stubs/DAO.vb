@@ -74,7 +74,6 @@ Public Class [Property]
     Public Property Value As Object
 End Class
 
-' The engine's own OpenDatabase and CreateDatabase go to its default workspace: itself.
 Public Class DBEngine : Inherits Workspace
     Friend Shared ReadOnly AllErrors As New Errors
     Public Property SystemDB As String
@@ -191,7 +190,6 @@ Public Class Database
         Return New TableDef With {.Name = Name, .Attributes = Attributes, .SourceTableName = SourceTableName, .Connect = Connect}
     End Function
 
-    ' A saved query is a view.
     Public Function CreateQueryDef(Name As String, SQLText As String) As QueryDef
         If Name <> "" Then Run("CREATE VIEW " & Q(Name) & " AS " & SQLText)
         Return New QueryDef With {.Name = Name, .SQL = SQLText}
@@ -241,7 +239,6 @@ Public Class TableDefs : Inherits DAOCollection(Of TableDef)
         List.Remove(td)
     End Sub
 
-    ' A table that is still in the file keeps its TableDef.
     Public Sub Refresh()
         Dim old = List.ToArray()
         List.Clear()
@@ -261,7 +258,7 @@ Public Class TableDef
     Public ReadOnly Property Indexes As New Indexes With {.Owner = Me}
     Public ReadOnly Property Properties As New Properties
 
-    Public Property Name() As String
+    Public Property Name As String
         Get
             Return m_Name
         End Get
@@ -376,7 +373,7 @@ Public Class Field
         Return Table?.Database IsNot Nothing
     End Function
 
-    Public Property Name() As String
+    Public Property Name As String
         Get
             Return m_Name
         End Get
@@ -386,7 +383,7 @@ Public Class Field
         End Set
     End Property
 
-    Public Property Size() As Integer
+    Public Property Size As Integer
         Get
             Return m_Size
         End Get
@@ -396,7 +393,7 @@ Public Class Field
         End Set
     End Property
 
-    Public Property Required() As Boolean
+    Public Property Required As Boolean
         Get
             Return m_Required
         End Get
@@ -406,7 +403,7 @@ Public Class Field
         End Set
     End Property
 
-    Public Property Value() As Object
+    Public Property Value As Object
         Get
             Return Recordset.GetValue(Ordinal)
         End Get
@@ -565,7 +562,7 @@ Public Class Recordset
         MoveTo(m_Position - 1)
     End Sub
 
-    Public Property Bookmark() As Byte()
+    Public Property Bookmark As Byte()
         Get
             Return BitConverter.GetBytes(CLng(Current()(0)))
         End Get
@@ -578,7 +575,7 @@ Public Class Recordset
         Return BitConverter.GetBytes(CLng(m_LastModified))
     End Function
 
-    Public Property Index() As String
+    Public Property Index As String
         Get
             Return m_Index
         End Get
@@ -600,7 +597,6 @@ Public Class Recordset
         Found(If(hit.Count = 0, -1, m_Rows.FindIndex(Function(r) r(0) = hit(0)(0))))
     End Sub
 
-    ' SQLite tries the criteria on each row, its values as parameters.
     Public Sub FindFirst(Criteria As String)
         Dim sql = "SELECT 1 FROM (SELECT " & String.Join(", ", Fields.List.Select(Function(f, i) "@p" & i & " AS " & Q(f.Name))) & ") WHERE " & Criteria
         Found(m_Rows.FindIndex(Function(r) m_Database.Query(sql, r.Skip(1).ToArray()).Data.Count > 0))
@@ -625,7 +621,6 @@ Public Class Recordset
         m_Adding = adding
     End Sub
 
-    ' Writes the fields that hold a value (after AddNew, those set).
     Public Sub Update()
         If m_Buffer Is Nothing Then Fail(3020, NoEdit)
         Dim cols = Enumerable.Range(1, Fields.Count).Where(Function(c) m_Buffer(c) IsNot Nothing).ToList()

@@ -16,7 +16,7 @@ Public Class Dictionary
         End Set
     End Property
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count As Integer
         Get
             Return m_Items.Count
         End Get

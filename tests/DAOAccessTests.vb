@@ -3,7 +3,7 @@
 Public Class DAOAccessTests
     Private ReadOnly m_File As String = Path.GetTempFileName() & ".mdb", m_Dao As New gi_.DAOAccess
 
-    ' Database 1 in workspace 1: table Item (ID, Name, Qty default 7), primary index ByID, three rows.
+    ' Database 1 of workspace 1: table Item, index ByID, three rows.
     Public Sub New()
         m_Dao.CreateWorkspace(1, "ws", "admin", "")
         m_Dao.CreateDatabase(1, 1, m_File, "")

@@ -4,7 +4,7 @@ Public Class WebKenTests
         Assert.Equal("False", wk.ePass1000Chk() & wk.Get_ePass_SerialNumber() & wk.Get_ePass_HashKey())
         Assert.False(wk.GetWebKenTankaData(d, msg))
         Assert.NotEqual("", msg)
-        server.Start("http://127.0.0.1:18080/") ' App.config's WebKenUrl
+        server.Start("http://127.0.0.1:18080/")
         Try
             d.Add("資材コード", "A0101")
             Assert.True(wk.GetWebKenTankaData(d, msg))

@@ -1,7 +1,6 @@
 Namespace Global.H2
 
 #Region "パラメータ画面"
-'○ 全パラメータ画面の共通フォーム.
 Public Class PrmForm
     Inherits Form
     Private ReadOnly m_Grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False,
@@ -33,12 +32,10 @@ End Class
 #End Region
 
 #Region "一覧選択画面"
-'○ 選択画面の共通フォーム.
 Public Class ListForm
     Inherits Form
     Private ReadOnly m_List As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HideSelection = False}
 
-    ' 選んだ行のキー. キャンセルは空.
     Public Shared Function Run(title As String, sdicPrm As Scripting.Dictionary, multi As Boolean) As Integer()
         Using f As New ListForm
             With f.m_List
@@ -58,7 +55,6 @@ End Class
 
 #Region "共通部品"
 Friend Module FormParts
-    ' モーダルで開き、OK なら True.
     Friend Function Open(f As Form, title As String, body As Control) As Boolean
         Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
         Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}

@@ -29,7 +29,7 @@ Public Class DAOAccess
         Return Td(intDatabase, strTable).Fields(strField)
     End Function
 
-    Public Property SystemDB() As String
+    Public Property SystemDB As String
         Get
             Return m_Engine.SystemDB
         End Get
@@ -209,7 +209,7 @@ Public Class DAOAccess
         Td(intDataBase, strTable).Indexes.Delete(strIndex)
     End Sub
 
-    Public Property Indexes_Name() As String
+    Public Property Indexes_Name As String
         Get
             Return m_Index.Name
         End Get
@@ -218,7 +218,7 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public Property Indexes_Primary() As Boolean
+    Public Property Indexes_Primary As Boolean
         Get
             Return m_Index.Primary
         End Get
@@ -227,7 +227,7 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public Property Indexes_Required() As Boolean
+    Public Property Indexes_Required As Boolean
         Get
             Return m_Index.Required
         End Get
@@ -236,7 +236,7 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public Property Indexes_Unique() As Boolean
+    Public Property Indexes_Unique As Boolean
         Get
             Return m_Index.Unique
         End Get
@@ -245,7 +245,7 @@ Public Class DAOAccess
         End Set
     End Property
 
-    Public Property Indexes_IgnoreNulls() As Boolean
+    Public Property Indexes_IgnoreNulls As Boolean
         Get
             Return m_Index.IgnoreNulls
         End Get
@@ -263,7 +263,7 @@ Public Class DAOAccess
         Return m_Field
     End Function
 
-    Public Property Fields_AllowZeroLength() As Boolean
+    Public Property Fields_AllowZeroLength As Boolean
         Get
             Return m_Field.AllowZeroLength
         End Get
