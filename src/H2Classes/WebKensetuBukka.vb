@@ -31,7 +31,8 @@ Public Class WebKensetuBukka
             Return False
         End Try
         For Each line In body.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            dicKey(line.Split(vbTab)(0)) = line.Split(vbTab)(1)
+            Dim nameValue = line.Split(vbTab)
+        dicKey(nameValue(0)) = nameValue(1)
         Next
         ErrorMessage = ""
         Return True
