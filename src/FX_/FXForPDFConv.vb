@@ -10,9 +10,7 @@ Public Class FX_DataOperator_G2
 
     Public Function DataGetVB6(ByRef xmlD As DOMDocument, ByRef sdicPrm As Dictionary) As Boolean
         Try
-            ' The call goes through the DataOperator type, which DataOperator_G2 must derive from
-            ' or implement.
-            Return DirectCast(G2, DataOperator).DataGetVB6(xmlD, sdicPrm)
+            Return G2.DataGetVB6(xmlD, sdicPrm)
         Catch ex As Exception
             ' Bare Throw keeps the stack trace; COM interop surfaces it as a VB6 error.
             Throw
@@ -27,7 +25,7 @@ Public Class FX_DataOperator_GI
 
     Public Function DataGetVB6(ByRef xmlD As DOMDocument, ByRef sdicPrm As Dictionary) As Boolean
         Try
-            Return DirectCast(GI, DataOperator).DataGetVB6(xmlD, sdicPrm)
+            Return GI.DataGetVB6(xmlD, sdicPrm)
         Catch ex As Exception
             Throw
         End Try

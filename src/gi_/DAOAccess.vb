@@ -175,9 +175,7 @@ Public Class DAOAccess
 
     Public ReadOnly Property Database_TableDefs(ByVal intDatabase As Integer) As DAO.TableDefs
         Get
-            ' CType throws InvalidCastException if the inner member returns something that is not
-            ' a DAO.TableDefs.
-            Return CType(m_objDAO.Database_TableDefs(intDatabase), DAO.TableDefs)
+            Return m_objDAO.Database_TableDefs(intDatabase)
         End Get
     End Property
 
@@ -638,9 +636,7 @@ Public Class DAOAccess
 
     Public ReadOnly Property Recordset_Fields(ByVal intRecordset As Integer) As DAO.Fields
         Get
-            ' CType throws InvalidCastException if the inner member returns something that is not
-            ' a DAO.Fields.
-            Return CType(m_objDAO.Recordset_Fields(intRecordset), DAO.Fields)
+            Return m_objDAO.Recordset_Fields(intRecordset)
         End Get
     End Property
 
