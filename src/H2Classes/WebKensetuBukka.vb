@@ -32,7 +32,7 @@ Public Class WebKensetuBukka
         End Try
         For Each line In body.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Dim nameValue = line.Split(vbTab)
-        dicKey(nameValue(0)) = nameValue(1)
+            dicKey(nameValue(0)) = nameValue(1)
         Next
         ErrorMessage = ""
         Return True
